@@ -196,7 +196,7 @@ Public Class CRaster
     End Property
 
     ' 读取文本文件
-    Sub Import2(ByVal FilName As String)
+    Sub Import(ByVal FilName As String)
         Dim hfile As Integer
         Dim sDummy As String
         Dim i, j As Integer
@@ -269,7 +269,7 @@ Public Class CRaster
 
             ' The offsets are in the row-major cell array. Rows grow southward because the
             ' file's first row is the top. With nCols = 10, south is +10, south-east is +11
-            ' and north-east is -9. Only Import2 fills them.
+            ' and north-east is -9. Only Import(FilName) fills them.
             ReDim _dblFDirPos(7)
             _dblFDirPos(0) = 1
             _dblFDirPos(1) = _nCols + 1

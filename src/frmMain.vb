@@ -38,7 +38,7 @@ Public Class frmMain
                 ' If the Data folder is missing this throws, and the toolbar buttons below stay
                 ' disabled.
                 For Each strFoldPath As String In System.IO.Directory.GetDirectories(strDataFol)
-                    nPos = strFoldPath.LastIndexOf("\")
+                    nPos = strFoldPath.LastIndexOfAny({"\"c, "/"c})
                     strTmp = strFoldPath.Substring(nPos + 1)
 
                     ' The match ignores case and may fall anywhere in the name. Such a name always
@@ -103,7 +103,7 @@ Public Class frmMain
             Dim tmpStr As String
             Dim strFolder As String
 
-            nPos = Folder.LastIndexOf("\")
+            nPos = Folder.LastIndexOfAny({"\"c, "/"c})
             strTmp = Folder.Substring(nPos + 1)
             ' Drops the first five characters of the folder name. For "Flood01", files are looked
             ' up as "<folder>\obsRain<type>01001.asc", "...01002.asc", and so on.
@@ -498,10 +498,10 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Valid DEM cells get 100. The key and file name are spelled "ReservoieCell", and lookups
-    ''' elsewhere must use the same spelling.
+    ''' Valid DEM cells get Value, 100 unless FrmSetResCell_Threshold gives another. The key and
+    ''' file name are spelled "ReservoieCell", and lookups elsewhere must use the same spelling.
     ''' </summary>
-    Private Sub CreateReservoirCellRaster()
+    Friend Sub CreateReservoirCellRaster(Optional ByVal Value As Double = 100)
         Dim newRaster As New CRaster
         Dim dbArray(0) As Double
         newRaster = colRaster.Item("DEM").Clone
@@ -518,7 +518,7 @@ Public Class frmMain
         For i = 0 To nRows - 1
             For j = 0 To nCols - 1
                 If dbArray(i * nCols + j) <> noValue Then
-                    dbArray(i * nCols + j) = 100
+                    dbArray(i * nCols + j) = Value
                 Else
                     dbArray(i * nCols + j) = noValue
                 End If

@@ -176,6 +176,59 @@ Public Class FrmSetRiverSection
 
     End Sub
 
+    ''' <summary>
+    ''' Classes each valid flow-accumulation cell by dblClass and writes the channel grids: class 0
+    ''' is hillslope (code 2, no channel values), class J a reach (code 40 + J, its values).
+    ''' </summary>
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim M As Integer = UBound(dblClass)
+        If M <= 1 Then
+            MessageBox.Show("尚未设置河道属性，请先设置河道属性", "保存提示")
+            Exit Sub
+        End If
+        Dim keys() As String = {KeyRiverCell, KeyRivBWidthCell, KeyRivBSlopeCell, KeyRivSSlopeCell, KeyManning}
+        Dim names() As String = {"河道单元", "河道底宽", "河道底坡", "河道边坡", "曼宁系数"}
+        Dim accum As CRaster = colRaster.Item(KeyFlowAccumu)
+        Dim dat() As Double = Nothing
+        accum.Export(dat)
+        Dim grids(4)() As Double
+        Dim I, J, K As Integer
+        For K = 0 To 4
+            grids(K) = dat.Clone()
+        Next
+        For I = 0 To accum.nCols * accum.nRows - 1
+            If dat(I) = accum.noValue Then Continue For
+            J = 0
+            While J < M - 1 AndAlso dat(I) >= dblClass(J + 1)
+                J += 1
+            End While
+            If J = 0 Then
+                grids(0)(I) = 2
+                For K = 1 To 4
+                    grids(K)(I) = accum.noValue
+                Next
+            Else
+                grids(0)(I) = 40 + J
+                grids(1)(I) = dblWidth(J)
+                grids(2)(I) = dblBSlope(J)
+                grids(3)(I) = dblSSlope(J)
+                grids(4)(I) = dblManning(J)
+            End If
+        Next
+        For K = 0 To 4
+            Dim newRaster As CRaster = accum.Clone()
+            newRaster.Key = keys(K)
+            newRaster.CRasterName = names(K)
+            newRaster.Import(grids(K))
+            If colRaster.Item(keys(K)) IsNot Nothing Then colRaster.Remove(keys(K))
+            colRaster.Add(newRaster)
+            newRaster.Export(strParamFol & "\para" & keys(K) & FASC)
+        Next
+        Accum_Num = dblClass(1)
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()

@@ -122,6 +122,34 @@ Module modMethod
 
     End Function
 
+    ''' <summary>
+    ''' Reads the grid into colRaster under Key (eImportNotCopy, eImportAndCopy) and copies it to the
+    ''' workspace name of Key (eImportAndCopy, eCopyNotImport). The first grid read while
+    ''' Gridinfo.InfoGot is False sets Gridinfo. Returns 1 when colRaster holds Key, else 0.
+    ''' </summary>
+    Public Function ImportCRaster(ByVal strFileName As String, ByVal Key As String, ByVal Mode As eImportRaster, ByVal CnName As String) As Integer
+        Dim header As grdheader = ImportHeadInfo(strFileName)
+        If Not header.InfoGot Then Return 0
+        If Mode <> eImportRaster.eCopyNotImport Then
+            Dim nowRaster As New CRaster
+            nowRaster.Import(strFileName)
+            nowRaster.Key = Key
+            nowRaster.CRasterName = CnName
+            If Not Gridinfo.InfoGot Then Gridinfo = header
+            If colRaster.Item(Key) IsNot Nothing Then colRaster.Remove(Key)
+            colRaster.Add(nowRaster)
+        End If
+        If Mode <> eImportRaster.eImportNotCopy Then
+            ' A grid already at its workspace name (land use and soil type in Data) is not copied
+            ' onto itself, since CopyASCFile deletes the target first.
+            Dim strTarget As String = GetRasterPath(Key)
+            If String.Compare(Path.GetFullPath(strFileName).Replace("\", "/"), Path.GetFullPath(strTarget).Replace("\", "/"), True) <> 0 Then
+                CopyASCFile(strFileName, Key)
+            End If
+        End If
+        Return IIf(colRaster.Item(Key) Is Nothing, 0, 1)
+    End Function
+
     Private Sub CopyASCFile(ByVal strfilename As String, ByVal key As String)
         Dim strCopyTo As String = Nothing
         Select Case UCase(key)
