@@ -126,6 +126,9 @@ Public Class frmInitParameters
             If nLoop <= 0 Then
                 nLoop = 1
             End If
+            ' The settings of the first run are written before they are checked.
+            CurSoilWater = Val(TextBox1.Text)
+            ConfigFileSetting(FileConfig, hisFlood)
             ' A result above 0 means the config check found errors. The running state and progress
             ' display are reset before the message is shown, so the form stays usable.
             If ConfilValidate(FileConfig, content) > 0 Then

@@ -218,11 +218,11 @@ Public Class frmSensity
             Case STPropKey(4) : W_Cfc = Value
             Case STPropKey(5) : W_Ks = Value
             Case STPropKey(6) : W_b = Value
-            Case LUPropFName(2) : W_Fper = Value
-            Case LUPropFName(3) : W_Iu = Value
-            Case LUPropFName(4) : W_LAI = Value
-            Case LUPropFName(5) : W_v = Value
-            Case LUPropFName(6) : W_n = Value
+            Case LUPropKey(2) : W_Fper = Value
+            Case LUPropKey(3) : W_Iu = Value
+            Case LUPropKey(4) : W_LAI = Value
+            Case LUPropKey(5) : W_v = Value
+            Case LUPropKey(6) : W_n = Value
         End Select
     End Sub
     ''' <summary>
@@ -322,6 +322,8 @@ Public Class frmSensity
             Else
                 interSpacing = 0
             End If
+            ' The settings of the run about to start are written before they are checked.
+            ConfigFileSetting(strWrksapce, hisFlood)
             ' A result above 0 means validation failed. msgText then holds the reason, the UI is
             ' put back and no model run starts.
             If ConfilValidate(strWrksapce, msgText) > 0 Then
@@ -705,15 +707,14 @@ Public Class frmSensity
         Dim i, j As Integer
         Dim FilPath As String = Nothing
 
-        ReDim dat(Gridinfo.ncols * Gridinfo.nrows - 1)
-        colRaster.Item(SelParamKey).Import(dat)
+        colRaster.Item(SelParamKey).Export(dat)
         For i = 0 To Gridinfo.nrows - 1
             For j = 0 To Gridinfo.ncols - 1
                 If dat(i * Gridinfo.ncols + j) = Gridinfo.NODATA_value Then
                 Else
-                    ' Valid cells have selectValue added to them. NODATA cells are skipped so the
-                    ' mask is kept.
-                    dat(i * Gridinfo.ncols + j) = dat(i * Gridinfo.ncols + j) + selectValue
+                    ' Valid cells are scaled by the ratio, as that row's run scaled them (selectValue
+                    ' / 100). NODATA cells are skipped so the mask is kept.
+                    dat(i * Gridinfo.ncols + j) = dat(i * Gridinfo.ncols + j) * selectValue / 100
 
                 End If
             Next
@@ -723,7 +724,7 @@ Public Class frmSensity
         ' Land-use keys are searched from index 2 first, then soil keys.
         For k = 2 To UBound(LUPropKey)
             If SelParamKey = LUPropKey(k) Then
-                FilPath = strParamFol & "\" & LUPropFName(k)
+                FilPath = strParamFol & "\" & LUPropFName(k) & FASC
                 Exit For
             End If
         Next
@@ -732,7 +733,7 @@ Public Class frmSensity
         If k > UBound(LUPropKey) Then
             For k = 2 To UBound(STPropKey)
                 If SelParamKey = STPropKey(k) Then
-                    FilPath = strParamFol & "\" & STPropFName(k)
+                    FilPath = strParamFol & "\" & STPropFName(k) & FASC
                     Exit For
                 End If
             Next

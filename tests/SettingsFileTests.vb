@@ -1,0 +1,37 @@
+Public Class SettingsFileTests
+    <Fact>
+    Public Sub SavedSettingsLoadBack()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".config")
+        Dim saved As New CFilesConfig With {.filename = file, .WorkSpace = "C:\basin", .paramManning = "C:\basin\Parameter\paraManning.asc",
+                                            .Time_Delta = "30", .Accum_Num = "5", .simuDischarge = "simuDischarge30.0.txt"}
+        saved.RnCountOfTimes = "3"
+        saved.RnValues = {"r1.asc", "r2.asc", "r3.asc"}
+        saved.SaveConfig()
+        Dim loaded As New CFilesConfig With {.filename = file}
+        loaded.LoadConfig()
+        Assert.Equal("C:\basin", loaded.WorkSpace)
+        Assert.Equal("C:\basin\Parameter\paraManning.asc", loaded.paramManning)
+        Assert.Equal("3", loaded.RnCountOfTimes)
+        Assert.Equal({"r1.asc", "r2.asc", "r3.asc"}, loaded.RnValues)
+        Assert.Equal("30", loaded.Time_Delta)
+        Assert.Equal("5", loaded.Accum_Num)
+        Assert.Equal("simuDischarge30.0.txt", loaded.simuDischarge)
+        Assert.Contains("paraManning=", IO.File.ReadAllText(file))
+
+        ' A field left Nothing removes its key.
+        saved.paramManning = Nothing
+        saved.SaveConfig()
+        Assert.DoesNotContain("paraManning=", IO.File.ReadAllText(file))
+        loaded.LoadConfig()
+        Assert.Equal("", loaded.paramManning)
+    End Sub
+
+    <Fact>
+    Public Sub BusyPeriodEndsWithoutAMessage()
+        Using d As New Driver
+            MemReduce()
+            Driver.Pump(200)
+            Assert.Empty(d.Messages)
+        End Using
+    End Sub
+End Class
