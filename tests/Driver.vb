@@ -16,6 +16,8 @@ Public Class Driver
     Private WithEvents Ticker As New Timer With {.Interval = 50, .Enabled = True}
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+        ' A dialog component shows the same window each time, so a closed one is answered anew.
+        Handled.RemoveWhere(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse Not f.Visible OrElse Not Handled.Add(f) Then Continue For
             Dim dialog As Form = f
