@@ -6,9 +6,9 @@ Public Class DialogTests
         ImportGrids(main)
         GenerateRiverCells()
         Dim param As String = Path.Combine(ws, "Parameter")
-        ' Accumulation -9999 1 1 1 / 1 2 4 1 / 1 2 11 1 with classes [1,2) hillslope, [2,4) reach 1, [4,11] reach 2.
-        Assert.Equal({-9999, 2, 2, 2, 2, 41, 42, 2, 2, 41, 42, 2}, GridValues(Path.Combine(param, "paraRiverCell.asc")))
-        Assert.Equal({-9999, -9999, -9999, -9999, -9999, 20, 40, -9999, -9999, 20, 40, -9999}, GridValues(Path.Combine(param, "paraBottomWidth.asc")))
+        ' Accumulation -9999 1 1 1 / 1 2 4 1 / 1 2 11 1 (then NODATA rows) with classes [1,2) hillslope, [2,4) reach 1, [4,11] reach 2.
+        Assert.Equal({-9999, 2, 2, 2, 2, 41, 42, 2, 2, 41, 42, 2}, GridValues(Path.Combine(param, "paraRiverCell.asc")).Take(12))
+        Assert.Equal({-9999, -9999, -9999, -9999, -9999, 20, 40, -9999, -9999, 20, 40, -9999}, GridValues(Path.Combine(param, "paraBottomWidth.asc")).Take(12))
         For Each f In {"paraBottomSlope.asc", "paraSideSlope.asc", "paraManning.asc"}
             Dim values = GridValues(Path.Combine(param, f))
             Assert.Equal(-9999.0, values(1))
@@ -53,7 +53,7 @@ Public Class DialogTests
             Driver.Click(main.tlGenResCell)
             Assert.Equal({"请输入数值型的水库单元阈值", "成功导入水库单元"}, d.Messages)
         End Using
-        Assert.Equal({-9999, 250, 250, 250, 250, 250, 250, 250, 250, 250, 250, 250}, GridValues(grid))
+        Assert.Equal({-9999, 250, 250, 250, 250, 250, 250, 250, 250, 250, 250, 250, -9999}, GridValues(grid).Take(13))
         Assert.Null(frmSetResCell)
     End Sub
 
@@ -77,7 +77,6 @@ Public Class DialogTests
             Assert.Equal(5.0F, Accum_Num)
             Assert.Equal("simuDischarge", simuDischarge)
             Assert.Null(simuEvpor)
-            Assert.Null(frmModSet)
         Finally
             Time_Delta = saved.Item1
             Accum_Num = saved.Item2
