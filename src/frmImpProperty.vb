@@ -227,6 +227,9 @@ Public Class frmImpProperty
 
 
                     ReplaceBrank(strLine, strLineField)
+                    ' The empty record that export writes last has a blank name, which the split
+                    ' drops, so it has fewer than seven fields; it ends the table.
+                    If UBound(strLineField) < 6 Then Exit Do
                     With LanduseProper(iLoop)
 
                         .ID = Val(strLineField(0))
@@ -237,9 +240,8 @@ Public Class frmImpProperty
                         .LAI = Val(strLineField(4))
                         .v = Val(strLineField(5))
                         .n = Val(strLineField(6))
-                        ' A row whose Name comes back as Nothing does not advance iLoop, so the
-                        ' next line overwrites the same slot. Reading stops after nLP named rows
-                        ' or at end of file.
+                        ' Reading stops after nLP named rows, at the empty record or at end of
+                        ' file.
                         If Not .Name Is Nothing Then iLoop += 1
                     End With
                     If iLoop >= nLP Then Exit Do
@@ -305,7 +307,8 @@ Public Class frmImpProperty
             If nLanduseProper > 0 Then
                 Dim iIndex As Integer
                 With DataGridView1
-                    .RowCount = nLanduseProper + SaveType
+                    ' The classes and the new-row line, as SetControl lays them out.
+                    .RowCount = nLanduseProper + SaveType + 1
                     .ColumnCount = 7
                     For iIndex = 0 To nLanduseProper - 1
                         .Rows(iIndex).Cells(0).Value = LanduseProper(iIndex).ID.ToString
@@ -388,6 +391,7 @@ Public Class frmImpProperty
 
 
                     ReplaceBrank(strLine, strLineField)
+                    If UBound(strLineField) < 6 Then Exit Do
                     With SoiltypeProper(iLoop)
 
                         .ID = Val(strLineField(0))
@@ -456,7 +460,7 @@ Public Class frmImpProperty
             If nSP_UB > 0 Then
                 Dim iIndex As Integer
                 With DataGridView1
-                    .RowCount = nSP_UB + SaveType
+                    .RowCount = nSP_UB + SaveType + 1
                     .ColumnCount = 7
                     For iIndex = 0 To nSP_UB - 1
                         .Rows(iIndex).Cells(0).Value = SoiltypeProper(iIndex).ID.ToString

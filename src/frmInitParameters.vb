@@ -194,7 +194,8 @@ Public Class frmInitParameters
             ReDim PeakErr(nLoop - 1)
             With DataGridView1
                 .Rows.Clear()
-                .RowCount = nLoop
+                ' One row a run, plus the grid's new-row line, which is on by default.
+                .RowCount = nLoop + 1
             End With
             For i = 0 To nLoop - 1
                 disQ = Nothing
@@ -762,13 +763,13 @@ Public Class frmInitParameters
                 ' header from grid row i-1, because Discharge(0) is the observed series.
                 .ColumnCount = Discharge.Count
                 ' The row count comes from the observed series, so every simulated series is read
-                ' up to that length.
-                .RowCount = Discharge.Item(0).CountofSections
+                ' up to that length; the grid's new-row line comes last.
+                .RowCount = Discharge.Item(0).CountofSections + 1
                 .Columns(0).HeaderText = "观测流量"
                 For i = 1 To .ColumnCount - 1
                     .Columns(i).HeaderText = DataGridView1.Rows(i - 1).Cells(0).Value
                 Next
-                For i = 0 To .RowCount - 1
+                For i = 0 To .RowCount - 2
                     .Rows(i).HeaderCell.Value = (i + 1).ToString
                     For j = 0 To .ColumnCount - 1
                         .Rows(i).Cells(j).Value = Format(Discharge.Item(j).Discharge(i), "0.0")

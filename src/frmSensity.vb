@@ -388,7 +388,8 @@ Public Class frmSensity
 
                 With DataGridView1
                     .Rows.Clear()
-                    .RowCount = cntloop
+                    ' One row a run, plus the grid's new-row line, which is on by default.
+                    .RowCount = cntloop + 1
                 End With
                 For cntTime = 0 To cntloop - 1
                     aCDischarge = Nothing
@@ -675,7 +676,7 @@ Public Class frmSensity
         frmSChart.picChart.CreateGraphics.DrawImage(frmSChart.BMAP, 0, 0)
         With frmSChart.DataGridView1
             .Rows.Clear()
-            .RowCount = CountOfTime
+            .RowCount = CountOfTime + 1
             .ColumnCount = Discharge.Count
             For TimeTemp = 0 To Discharge.Count - 1
                 If TimeTemp = 0 Then

@@ -16,8 +16,6 @@ Public Class Driver
     Private WithEvents Ticker As New Timer With {.Interval = 50, .Enabled = True}
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
-        ' A dialog component shows the same window each time, so a closed one is answered anew.
-        Handled.RemoveWhere(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse Not f.Visible OrElse Not Handled.Add(f) Then Continue For
             Dim dialog As Form = f
@@ -37,6 +35,8 @@ Public Class Driver
             Dim name As ComboBox = All(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
             If name IsNot Nothing Then name.Text = Paths.Dequeue()
             All(f).OfType(Of Button).First(Function(b) {"OK", "Open", "Save"}.Contains(b.Text)).PerformClick()
+            ' A dialog component shows the same window each time, so it is answered anew.
+            Handled.Remove(f)
         ElseIf OnForm IsNot Nothing Then
             OnForm(f)
         End If
