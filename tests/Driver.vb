@@ -13,15 +13,29 @@ Public Class Driver
     Public ReadOnly Paths As New Queue(Of String)
     Public OnForm As Action(Of Form)
     Private ReadOnly Handled As New HashSet(Of Form)
+    Private ReadOnly Hooked As New HashSet(Of Form)
+    Private ReadOnly Shown As New Dictionary(Of Form, Date)
     Private WithEvents Ticker As New Timer With {.Interval = 50, .Enabled = True}
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse Not f.Visible OrElse Not Handled.Add(f) Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse Handled.Contains(f) Then Continue For
             Dim dialog As Form = f
+            If IsDialog(f) Then
+                ' A folder or file dialog lists its folder after it opens: it is confirmed once that
+                ' has had time, and again at each tick until it closes.
+                If Not Shown.ContainsKey(f) Then Shown(f) = Now
+                If Now < Shown(f).AddMilliseconds(300) Then Continue For
+            Else
+                Handled.Add(f)
+            End If
             f.BeginInvoke(New MethodInvoker(Sub() Answer(dialog)))
         Next
     End Sub
+
+    Private Shared Function IsDialog(ByVal f As Form) As Boolean
+        Return f.GetType().FullName.StartsWith("System.Windows.Forms.CommonDialog")
+    End Function
 
     Private Sub Answer(ByVal f As Form)
         Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -31,15 +45,22 @@ Public Class Driver
         ElseIf TypeOf f Is frmErrorInfomation Then
             Messages.Add(DirectCast(f, frmErrorInfomation).lblErrInfo.Text)
             f.Close()
-        ElseIf f.GetType().FullName.StartsWith("System.Windows.Forms.") Then
+        ElseIf IsDialog(f) Then
+            If Not f.Visible Then Exit Sub
+            If Hooked.Add(f) Then AddHandler f.VisibleChanged, AddressOf Hidden
             Dim name As ComboBox = All(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-            If name IsNot Nothing Then name.Text = Paths.Dequeue()
+            If name IsNot Nothing Then name.Text = Paths.Peek()
             All(f).OfType(Of Button).First(Function(b) {"OK", "Open", "Save"}.Contains(b.Text)).PerformClick()
-            ' A dialog component shows the same window each time, so it is answered anew.
-            Handled.Remove(f)
         ElseIf OnForm IsNot Nothing Then
             OnForm(f)
         End If
+    End Sub
+
+    ''' <summary>A file dialog that closes has taken its path.</summary>
+    Private Sub Hidden(ByVal sender As Object, ByVal e As EventArgs)
+        If DirectCast(sender, Form).Visible Then Exit Sub
+        Shown.Remove(sender)
+        If Paths.Count > 0 Then Paths.Dequeue()
     End Sub
 
     Public Shared Function All(ByVal parent As Control) As IEnumerable(Of Control)
@@ -76,8 +97,13 @@ Public Module Sample
         End Get
     End Property
 
+    ''' <summary>A new empty folder, so that a dialog opened on it has little to list.</summary>
+    Public Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "lms-tests", Guid.NewGuid().ToString("N"))).FullName
+    End Function
+
     Public Function NewWorkspace() As String
-        Dim ws As String = Path.Combine(Path.GetTempPath(), "lms" & Guid.NewGuid().ToString("N"))
+        Dim ws As String = NewFolder()
         For Each f As String In Directory.GetFiles(Source, "*", SearchOption.AllDirectories)
             Dim target As String = ws & f.Substring(Source.Length)
             Directory.CreateDirectory(Path.GetDirectoryName(target))

@@ -17,8 +17,7 @@ Public Class ImportTests
     <Fact>
     Public Sub FolderWithoutDataIsReportedAndLeavesTheToolbarOff()
         Dim main As New frmMain
-        Dim ws As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(ws)
+        Dim ws As String = NewFolder()
         Using d As New Driver
             main.FolderBrowserDialog1.SelectedPath = ws
             Driver.Click(main.tlWorkFolder)

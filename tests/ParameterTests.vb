@@ -2,7 +2,7 @@ Imports System.Reflection
 
 Public Class ParameterTests
     Private Shared Function TempFile(ByVal extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
+        Return Path.Combine(NewFolder(), "out" & extension)
     End Function
 
     Private Shared Function Values(ByVal ws As String, ByVal file As String) As Double()

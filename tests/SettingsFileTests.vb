@@ -1,7 +1,7 @@
 Public Class SettingsFileTests
     <Fact>
     Public Sub SavedSettingsLoadBack()
-        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".config")
+        Dim file As String = Path.Combine(NewFolder(), "lms.config")
         Dim saved As New CFilesConfig With {.filename = file, .WorkSpace = "C:\basin", .paramManning = "C:\basin\Parameter\paraManning.asc",
                                             .Time_Delta = "30", .Accum_Num = "5", .simuDischarge = "simuDischarge30.0.txt"}
         saved.RnCountOfTimes = "3"
