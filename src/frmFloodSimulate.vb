@@ -3,7 +3,6 @@
 ''' observed discharge.
 ''' </summary>
 Public Class frmFloodSimulate
-    Private SelectedIndex As Integer = -1
     ''' <summary>
     ''' The rain-type code (1 to 4) of each ComboBox2 item, index for index.
     ''' </summary>
@@ -19,7 +18,7 @@ Public Class frmFloodSimulate
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
-        SelectedIndex = ComboBox1.SelectedIndex
+        Dim SelectedIndex As Integer = ComboBox1.SelectedIndex
         ComboBox2.Items.Clear()
         IPTypes.Clear()
         If SelectedIndex < 0 OrElse Not Flood(SelectedIndex).IsInterpolate Then Exit Sub
@@ -41,7 +40,7 @@ Public Class frmFloodSimulate
             Exit Sub
         End If
         Try
-            ImportFlood(Flood(SelectedIndex).FilePath, SelectedIndex + 1, hisFlood, 0)
+            ImportFlood(Flood(ComboBox1.SelectedIndex).FilePath, ComboBox1.SelectedIndex + 1, hisFlood, 0)
             Dim simFile As String = ConfigFileSetting(FileConfig, hisFlood)
             If ConfilValidate(FileConfig, content) > 0 Then
                 If frmErrInfo Is Nothing OrElse frmErrInfo.IsDisposed Then
