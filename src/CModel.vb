@@ -1354,7 +1354,9 @@ Public Class CModel
 
     ''' <summary>下流单元循环检察函数</summary>
     Private Function nextCell(ByVal dir As Integer, ByVal c As Integer, ByVal r As Integer, ByRef cc As Integer, ByRef rr As Integer) As Integer
-        ' Returns 1 only when the downstream position is inside 0..ncols-1 and 0..nrows-1.
+        ' c and r are 1-based. Returns 1 only when the downstream position is inside
+        ' 1..ncols and 1..nrows, so the outlet's downstream cell must lie inside the grid (on
+        ' NODATA); a cell that drains off the grid leaves the basin uncounted.
         ' Otherwise cc and rr are set back to the input and -1 is returned.
         If dir = -9999 Then
             Return -1
@@ -1386,7 +1388,7 @@ Public Class CModel
                 cc = c + 1
                 rr = r - 1
         End Select
-        If cc >= 0 And cc < Gridinfo.ncols And rr >= 0 And rr < Gridinfo.nrows Then
+        If cc >= 1 And cc <= Gridinfo.ncols And rr >= 1 And rr <= Gridinfo.nrows Then
             Return 1
         Else
             cc = c
@@ -1489,12 +1491,12 @@ Public Class CModel
                 rTmp = r
                 Do While grdDirect(rTmp * Gridinfo.ncols + cTmp) <> Gridinfo.NODATA_value
                     grdAccum(rTmp * Gridinfo.ncols + cTmp) += 1
-                    found = nextCell(grdDirect(rTmp * Gridinfo.ncols + cTmp), cTmp, rTmp, cc, rr)
+                    found = nextCell(grdDirect(rTmp * Gridinfo.ncols + cTmp), cTmp + 1, rTmp + 1, cc, rr)
                     If found = -1 Then
                         Exit Do
                     End If
-                    cTmp = cc
-                    rTmp = rr
+                    cTmp = cc - 1
+                    rTmp = rr - 1
                 Loop
             Next
         Next

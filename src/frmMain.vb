@@ -36,8 +36,10 @@ Public Class frmMain
                 Dim strTmp As String = Nothing
                 Dim tmpFR As New cFloodRecord
                 ' If the Data folder is missing this throws, and the toolbar buttons below stay
-                ' disabled.
-                For Each strFoldPath As String In System.IO.Directory.GetDirectories(strDataFol)
+                ' disabled. The folders go in name order, so that Flood(i) is the flood numbered i + 1.
+                Dim strFolders() As String = System.IO.Directory.GetDirectories(strDataFol)
+                Array.Sort(strFolders, StringComparer.OrdinalIgnoreCase)
+                For Each strFoldPath As String In strFolders
                     nPos = strFoldPath.LastIndexOfAny({"\"c, "/"c})
                     strTmp = strFoldPath.Substring(nPos + 1)
 

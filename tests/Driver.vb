@@ -155,9 +155,9 @@ Public Module Sample
     End Sub
 
     ''' <summary>A workspace with every input of a model run in place.</summary>
-    Public Function PreparedWorkspace() As String
+    Public Function PreparedWorkspace(Optional ByVal ws As String = Nothing) As String
         Dim main As New frmMain
-        Dim ws As String = ChooseWorkspace(main)
+        ws = ChooseWorkspace(main, ws)
         ImportGrids(main)
         GenerateRiverCells()
         DistributeProperties(frmImpProperty.eImportDataType.eLanduse)

@@ -33,4 +33,60 @@ Public Class RunTests
         Assert.False(File.Exists(Path.Combine(ws, "Simulation", "simuDischargeFlood01.txt")))
         form.Close()
     End Sub
+
+    <Fact>
+    Public Sub FloodsAreListedInNameOrderAndTheLastRunsOnItsOwnFiles()
+        Dim ws As String = NewWorkspace()
+        AddFlood(ws, 3, 4)
+        AddFlood(ws, 2, 5)
+        PreparedWorkspace(ws)
+        Assert.Equal({"Flood01", "Flood02", "Flood03"}, Flood.Select(Function(f) f.FloodName))
+        Dim form As New frmFloodSimulate
+        form.Show()
+        form.ComboBox1.SelectedIndex = 2
+        Using d As New Driver
+            Driver.Click(form.Button1)
+            Assert.Empty(d.Messages)
+        End Using
+        Dim config As New CFilesConfig With {.filename = Path.Combine(ws, "lms.config")}
+        config.LoadConfig()
+        Assert.EndsWith("Flood03\obsDischarge03.txt", config.ObsDischarge)
+        Assert.Equal("4", config.RnCountOfTimes)
+        Assert.EndsWith("Flood03\obsRain103004.asc", config.RnValues(3))
+        Assert.Equal(5, File.ReadAllLines(Path.Combine(ws, "Simulation", "simuDischargeFlood03.txt")).Length)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OutletDrainingOntoTheLastRowReportsDischarge()
+        Dim ws As String = NewWorkspace()
+        For Each grid As String In Directory.GetFiles(ws, "*.asc", SearchOption.AllDirectories)
+            Dim lines = File.ReadAllLines(grid)
+            lines(1) = "nrows 4"
+            File.WriteAllLines(grid, lines.Take(lines.Length - 1))
+        Next
+        PreparedWorkspace(ws)
+        Dim form As New frmFloodSimulate
+        form.Show()
+        Using d As New Driver
+            Driver.Click(form.Button1)
+            Assert.Empty(d.Messages)
+        End Using
+        Dim sim = File.ReadAllLines(Path.Combine(ws, "Simulation", "simuDischargeFlood01.txt")).Skip(1).Select(Function(l) Single.Parse(l.Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries)(0)))
+        Assert.True(sim.Max() > 0)
+        form.Close()
+    End Sub
+
+    ''' <summary>Data\FloodNN: the sample flood's first steps under the number n.</summary>
+    Private Sub AddFlood(ByVal ws As String, ByVal n As Integer, ByVal steps As Integer)
+        Dim src As String = Path.Combine(ws, "Data", "Flood01"), dst As String = Path.Combine(ws, "Data", "Flood" & Format(n, "00"))
+        Directory.CreateDirectory(dst)
+        Dim data = File.ReadAllLines(Path.Combine(src, "dataFlood01.txt"))
+        data(0) = data(0).Replace(" 60 6 ", " 60 " & steps & " ")
+        File.WriteAllLines(Path.Combine(dst, "dataFlood" & Format(n, "00") & ".txt"), data.Take(steps + 2))
+        File.WriteAllLines(Path.Combine(dst, "obsDischarge" & Format(n, "00") & ".txt"), File.ReadAllLines(Path.Combine(src, "obsDischarge01.txt")).Take(steps + 1))
+        For i As Integer = 1 To steps
+            File.Copy(Path.Combine(src, "obsRain101" & Format(i, "000") & ".asc"), Path.Combine(dst, "obsRain1" & Format(n, "00") & Format(i, "000") & ".asc"))
+        Next
+    End Sub
 End Class
