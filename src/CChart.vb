@@ -54,6 +54,7 @@ Public Class CChart
                     drawPolyline(gr, cptCenter, Value, j, bColor1, False, Interval)
                 End If
             Next
+            bColor1.Dispose()
 
             Return cl
         End Using
@@ -78,6 +79,7 @@ Public Class CChart
                     drawPolyline2(gr, cptCenter, Value, j, bColor1, False, Interval)
                 End If
             Next
+            bColor1.Dispose()
 
             Return cl
         End Using
@@ -100,13 +102,13 @@ Public Class CChart
             ' Each series gets an equal share of 80% of one slot. For example, delX = 50 with 2
             ' series gives bars 20 wide.
             _DBarX = delX * 0.8 / CountOfSeries
+            ' Each call with index j draws the bar of value j-1, so j runs from 1.
             For j As Integer = 1 To ubValue
-                If j > 1 Then
-                    drawBar(gr, cptCenter, Value, j, bColor1, False, Interval)
-                End If
+                drawBar(gr, cptCenter, Value, j, bColor1, False, Interval)
             Next
-            ' Moves the next bar series one bar width to the right. Nothing in this class lowers
-            ' it again.
+            bColor1.Dispose()
+            ' Moves the next bar series one bar width to the right. DrawCoordinate2 sets it back
+            ' to the first series.
             _IDSeries += 1
 
             Return cl
@@ -138,7 +140,7 @@ Public Class CChart
         End If
 
         bmpBuffer = New System.Drawing.Bitmap(pWidth, pHeight)
-        Using gra As Graphics = Graphics.FromImage(bmpBuffer)
+        Using gra As Graphics = Graphics.FromImage(bmpBuffer), labelFont As New Font("宋体", 9)
             ' With Maximum = 4500, Yscale = 100 and Yn = 45. maxY is then 4700, which leaves two
             ' steps of headroom above the data.
             Yscale = GetYMax(Maximum)
@@ -170,13 +172,13 @@ Public Class CChart
             If Interval = 0 Then Interval = 1
             Dim g As Integer
             For g = 1 To Yn Step Interval
-                gra.DrawString((g * Yscale).ToString, New Font("宋体", 9), Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * Yscale * MaxH / maxY - 6))
+                gra.DrawString((g * Yscale).ToString, labelFont, Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * Yscale * MaxH / maxY - 6))
                 gra.DrawLine(Pens.Black, ptCenter.X - 3, ptCenter.Y - g * Yscale * MaxH / maxY, ptCenter.X, ptCenter.Y - g * Yscale * MaxH / maxY)
 
             Next
             ' The top whole step is always labelled, even when the stepped loop skipped it.
             g = Yn
-            gra.DrawString((g * Yscale).ToString, New Font("宋体", 9), Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * Yscale * MaxH / maxY - 6))
+            gra.DrawString((g * Yscale).ToString, labelFont, Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * Yscale * MaxH / maxY - 6))
             gra.DrawLine(Pens.Black, ptCenter.X - 3, ptCenter.Y - g * Yscale * MaxH / maxY, ptCenter.X, ptCenter.Y - g * Yscale * MaxH / maxY)
             Interval = (Int(n / 6 + 0.5))
             If Interval = 0 Then Interval = 1
@@ -185,7 +187,7 @@ Public Class CChart
             ' cLabel holds a single empty entry, so any n > 1 takes this path.
             If UBound(XLabel.Text) < n - 1 Then
                 For i As Integer = 1 To n Step Interval
-                    gra.DrawString(i.ToString, New Font("宋体", 9), Brushes.Black, New PointF(ptCenter.X + i * delX - 5, ptCenter.Y + 5))
+                    gra.DrawString(i.ToString, labelFont, Brushes.Black, New PointF(ptCenter.X + i * delX - 5, ptCenter.Y + 5))
                 Next
             Else
                 For i As Integer = 1 To n Step Interval
@@ -209,9 +211,10 @@ Public Class CChart
         End If
 
         bmpBuffer = New System.Drawing.Bitmap(pWidth, pHeight)
-        Using gra As Graphics = Graphics.FromImage(bmpBuffer)
+        Using gra As Graphics = Graphics.FromImage(bmpBuffer), labelFont As New Font("宋体", 7.5)
 
             DelY = (Maximum - Minimum) / 10
+            _IDSeries = 1
 
             ' The range includes 10% headroom above Maximum. For example, Maximum 100 and Minimum
             ' 20 give maxY = 90.
@@ -243,10 +246,10 @@ Public Class CChart
             gra.DrawString(YUnit.Text, YUnit.Font, YUnit.Brush, New PointF(0, 7))
             Dim Interval As Single = Int(10 / YItemCount + 0.5)
             If Interval = 0 Then Interval = 1
-            ' With YItemCount = 5, g takes the values 0, 5 and 10. That labels Minimum, the
-            ' midpoint and Maximum, since each g step is worth DelY in value.
-            For g As Single = 0 To 10 Step YItemCount
-                gra.DrawString(Format(Minimum + g * DelY, "0.0").ToString, New Font("宋体", 7.5), Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * DelH * DelY - 6))
+            ' With YItemCount = 5, Interval is 2 and g takes the values 0, 2, ... 10. That labels
+            ' Minimum to Maximum in five steps, since each g step is worth DelY in value.
+            For g As Single = 0 To 10 Step Interval
+                gra.DrawString(Format(Minimum + g * DelY, "0.0").ToString, labelFont, Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * DelH * DelY - 6))
                 gra.DrawLine(Pens.Black, ptCenter.X - 3, ptCenter.Y - g * DelH * DelY, ptCenter.X, ptCenter.Y - g * DelH * DelY)
 
             Next
@@ -256,7 +259,7 @@ Public Class CChart
 
             If UBound(XLabel.Text) < n - 1 Then
                 For i As Integer = 1 To n Step Interval
-                    gra.DrawString(Format(i, "0.0"), New Font("宋体", 7.5), Brushes.Black, New PointF(ptCenter.X + i * delX - 5, ptCenter.Y + 5))
+                    gra.DrawString(Format(i, "0.0"), labelFont, Brushes.Black, New PointF(ptCenter.X + i * delX - 5, ptCenter.Y + 5))
                 Next
             Else
                 For i As Integer = 1 To n Step Interval

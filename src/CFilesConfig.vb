@@ -362,15 +362,16 @@ Public Class CFilesConfig
         GetOrWriteIniFileString(filename, RainsDataSection, RnTypeOfInterpolationKey, RnTypeOfInterpolation, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(filename, RainsDataSection, RnNameOfFloodKey, RnNameOfFlood, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(filename, RainsDataSection, RnFormatOfFilesNameKey, RnFormatOfFilesName, eAccessMode.WriteProfileString)
-        ' RnValues must already be allocated, through RnCountOfTimes or LoadConfig. UBound on
-        ' Nothing throws here and stops the save partway. Any keys after this point would not be
-        ' written.
-        For i As Integer = 0 To UBound(RnValues)
-            ' Keys are rebuilt here so they match the "Rain_N" names LoadConfig reads, whatever
-            ' the setter produced.
-            RnValuesKey(i) = "Rain_" & (i + 1).ToString
-            GetOrWriteIniFileString(filename, RainsDataSection, RnValuesKey(i), RnValues(i), eAccessMode.WriteProfileString)
-        Next
+        ' RnValues stays Nothing until RnCountOfTimes is set or LoadConfig runs: then there is no
+        ' rain entry to write, and the sections below are still written.
+        If RnValues IsNot Nothing Then
+            For i As Integer = 0 To UBound(RnValues)
+                ' Keys are rebuilt here so they match the "Rain_N" names LoadConfig reads, whatever
+                ' the setter produced.
+                RnValuesKey(i) = "Rain_" & (i + 1).ToString
+                GetOrWriteIniFileString(filename, RainsDataSection, RnValuesKey(i), RnValues(i), eAccessMode.WriteProfileString)
+            Next
+        End If
 
         GetOrWriteIniFileString(filename, ModelSettingSection, ModelUnitKey, ModelUnit, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(filename, ModelSettingSection, Time_DeltaKey, Time_Delta, eAccessMode.WriteProfileString)

@@ -76,9 +76,10 @@ Public Class CModel
         Dim xllcorner As Double
         Dim yllcorner As Double
         ''' <summary>
-        ''' cellsize and NODATA_value are integers, so CInt rounds a fractional header value.
+        ''' NODATA_value is an integer, so CInt rounds a fractional header value; cellsize keeps its
+        ''' fraction.
         ''' </summary>
-        Dim cellsize As Integer
+        Dim cellsize As Double
         Dim NODATA_value As Integer
     End Structure
     Private Structure xDATE
@@ -581,7 +582,7 @@ Public Class CModel
             Gridinfo.yllcorner = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBrank(strRecordLine, strData)
-            Gridinfo.cellsize = CInt(strData(I))
+            Gridinfo.cellsize = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBrank(strRecordLine, strData)
             Gridinfo.NODATA_value = CInt(strData(I))
@@ -599,6 +600,7 @@ Public Class CModel
             Next
             FileSystem.FileClose(GridFileHandle)
         Catch ex As Exception
+            FileSystem.FileClose(GridFileHandle)
             MessageBox.Show("Exception Source:" & ex.Source & vbNewLine & "Exception Message:" & ex.Message & vbNewLine, "错误消息")
         End Try
 
@@ -835,6 +837,8 @@ Public Class CModel
             End If
             u = p1 + Math.Sqrt(p2 + p3 * alpha * power(grdFlowQ(y * ncols + x) + 0.001, m))  '加0.001可以防止u太小接近0.导致上一时段的水量异常大
             h = grdChanH(y * ncols + x)
+            slp = 0.00001
+            dir = nextCell(grdFlowDir(y * ncols + x), x + 1, y + 1, downX, downY)
             If dir = 1 Then                '确定单元的下游是一个单元，流量下传
                 If subid = grdSubbasin((downY - 1) * ncols + (downX - 1)) Then               '下游单元与当前单元属于相同的子流域
                     h_old = grdChanH((downY - 1) * ncols + (downX - 1))
@@ -1025,10 +1029,10 @@ Public Class CModel
                 Continue For
             End If
             s = grdSideSlope(ll)
-            ' Taken together, these two lines leave s no larger than 1 before conversion. A
-            ' side slope of 0 makes Sin zero and Param3 infinite.
+            ' Taken together, these two lines keep s between 1 and 89 degrees before conversion.
+            ' A side slope of 0 would make Sin zero and Param3 infinite.
             If s >= 90 Then s = 89
-            If s >= 1 Then s = 1
+            If s < 1 Then s = 1
             grdSideSlope(ll) = s / 57.2958                  '将角度转换为弧度传入中间变量
             ' Bed slope is read in degrees and stored as its sine, the same as grdSlope in
             ' run.
@@ -1113,9 +1117,9 @@ Public Class CModel
         End If
 
         If Ep_c > grdPrecip(i) + grdWc(i) Then
-            grdWc(i) = 0
             pPn = 0
             pEa_c = grdPrecip(i) + grdWc(i)
+            grdWc(i) = 0
         Else
             ' For example, LAI 1.5 gives capacity 3, so storage 2 plus rain 2 passes 1 through
             ' as Pn and keeps 3 before evaporation.
@@ -1149,9 +1153,9 @@ Public Class CModel
         End If
 
         If Ep_u > Pn + grdWu(i) Then            '雨强+前一时段土壤蓄量
-            grdWu(i) = 0
             pPu = 0
             pEa_u = Pn + grdWu(i)
+            grdWu(i) = 0
         Else
             Iu = grdLanduse_Iu(i)               '土地利用的下土层截留值
             grdWu(i) += Pn
@@ -1316,7 +1320,7 @@ Public Class CModel
             Gridinfo.yllcorner = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBrank(strRecordLine, strData)
-            Gridinfo.cellsize = CInt(strData(I))
+            Gridinfo.cellsize = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBrank(strRecordLine, strData)
             Gridinfo.NODATA_value = CInt(strData(I))

@@ -209,15 +209,17 @@ Public Class CModelConfig
         GetOrWriteIniFileString(FileName, RainsDataSection, RnNameOfFlood.KeyName, RnNameOfFlood.KeyValue, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(FileName, RainsDataSection, RnFormatOfFilesName.KeyName, RnFormatOfFilesName.KeyValue, eAccessMode.WriteProfileString)
         Dim iIndex As Integer
-        ' RnValues must be allocated, by LoadConfig or the RnCountOfTimes setter, before saving,
-        ' because UBound fails on Nothing. The number of RainsN keys written follows the array
-        ' length, not the stored count value.
-        For iIndex = 1 To UBound(RnValues) + 1
-            ' An empty slot gets a named key with no value, which deletes that RainsN entry from
-            ' the file.
-            If RnValues(iIndex - 1) Is Nothing Then RnValues(iIndex - 1) = New CConfigKey("Rains" & iIndex.ToString)
-            GetOrWriteIniFileString(FileName, RainsDataSection, RnValues(iIndex - 1).KeyName, RnValues(iIndex - 1).KeyValue, eAccessMode.WriteProfileString)
-        Next
+        ' RnValues stays Nothing until LoadConfig or the RnCountOfTimes setter sizes it: then no
+        ' RainsN key is written. The number of RainsN keys written follows the array length, not
+        ' the stored count value.
+        If RnValues IsNot Nothing Then
+            For iIndex = 1 To UBound(RnValues) + 1
+                ' An empty slot gets a named key with no value, which deletes that RainsN entry from
+                ' the file.
+                If RnValues(iIndex - 1) Is Nothing Then RnValues(iIndex - 1) = New CConfigKey("Rains" & iIndex.ToString)
+                GetOrWriteIniFileString(FileName, RainsDataSection, RnValues(iIndex - 1).KeyName, RnValues(iIndex - 1).KeyValue, eAccessMode.WriteProfileString)
+            Next
+        End If
 
 
         GetOrWriteIniFileString(FileName, ModelSettingSection, ModelUnit.KeyName, ModelUnit.KeyValue, eAccessMode.WriteProfileString)
@@ -227,6 +229,7 @@ Public Class CModelConfig
         GetOrWriteIniFileString(FileName, ModelSettingSection, Base_Flow_Unit.KeyName, Base_Flow_Unit.KeyValue, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, Accum_Area.KeyName, Accum_Area.KeyValue, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, Accum_Area_Unit.KeyName, Accum_Area_Unit.KeyValue, eAccessMode.WriteProfileString)
+        GetOrWriteIniFileString(FileName, ModelSettingSection, K.KeyName, K.KeyValue, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, AlgoEvpor.KeyName, AlgoEvpor.KeyValue, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, AlgoSurFlow.KeyName, AlgoSurFlow.KeyValue, eAccessMode.WriteProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, AlgoSloFlow.KeyName, AlgoSloFlow.KeyValue, eAccessMode.WriteProfileString)
@@ -293,6 +296,7 @@ Public Class CModelConfig
         GetOrWriteIniFileString(FileName, ModelSettingSection, Base_Flow_Unit.KeyName, Base_Flow_Unit.KeyValue, eAccessMode.GetProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, Accum_Area.KeyName, Accum_Area.KeyValue, eAccessMode.GetProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, Accum_Area_Unit.KeyName, Accum_Area_Unit.KeyValue, eAccessMode.GetProfileString)
+        GetOrWriteIniFileString(FileName, ModelSettingSection, K.KeyName, K.KeyValue, eAccessMode.GetProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, AlgoEvpor.KeyName, AlgoEvpor.KeyValue, eAccessMode.GetProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, AlgoSurFlow.KeyName, AlgoSurFlow.KeyValue, eAccessMode.GetProfileString)
         GetOrWriteIniFileString(FileName, ModelSettingSection, AlgoSloFlow.KeyName, AlgoSloFlow.KeyValue, eAccessMode.GetProfileString)

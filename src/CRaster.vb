@@ -37,7 +37,7 @@ Public Class CRaster
 
     Private _dblXcorner As Double   ' 单元左下角的投影坐标
     Private _dblYcorner As Double   ' 单元左下角的投影坐标
-    Private _dblCellsize As Integer      ' 在程序中每个单元的大小(以像素点为单位)
+    Private _dblCellsize As Double      ' 在程序中每个单元的大小(以像素点为单位)
     Private _dblNoValue As Double         ' 空值方格时的赋值
     Private _dblCellValue() As Double = New [Double](0) {}      ' 存放栅格单元属性值
     Private _MaxValue As Double = -999999
@@ -282,7 +282,8 @@ Public Class CRaster
 
         Catch ex As Exception
             ' Errors are shown and swallowed, and the sub returns normally with whatever was
-            ' read so far.
+            ' read so far. The file is closed.
+            FileClose(hfile)
             MessageBox.Show("Exception Source:" & ex.Source & _
                                     vbNewLine & "Exception Message:" & ex.Message & _
                                     vbNewLine, "错误消息")
@@ -428,6 +429,7 @@ Public Class CRaster
                     ' _colorMap must already cover every cell, via SetDefaultColor or
                     ' ImportColorRamp.
                     If _dblCellValue(index) <> _dblNoValue Then
+                        brush.Dispose()
                         brush = New SolidBrush(_colorMap(index))
                         ' Each cell is one page unit square, so PageScale alone sets its size
                         ' on screen.
@@ -464,6 +466,7 @@ Public Class CRaster
                 For DrawX = 0 To _nCols - 1
                     index = DrawY * _nCols + DrawX
                     If _dblCellValue(index) <> _dblNoValue Then
+                        brush.Dispose()
                         brush = New SolidBrush(_colorMap(index))
                         g.FillRectangle(brush, DrawX, DrawY, 1, 1)
                     End If

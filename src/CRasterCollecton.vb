@@ -51,7 +51,7 @@ Public Class CRasterCollecton
 
         Catch ex As Exception
             '如果添加过程中，出现异常，就会回滚所作的修改，返回-1表示失败。
-            If Item(ret) Is Raster Then List.Remove(Raster)
+            If Item(ret) Is Raster Then List.RemoveAt(ret)
             ' Drops the key only when it maps to this raster, so an item already stored under
             ' the same key keeps its entry.
             If _KeyHashTable(Raster.Key) Is Raster Then _KeyHashTable.Remove(Raster.Key)
@@ -69,9 +69,9 @@ Public Class CRasterCollecton
     Public Function Remove(ByVal Raster As CRaster) As Integer
         Dim Index As Integer, IsSelected As Boolean, TotalItem As Integer
         Try
+            TotalItem = Count
             Index = ListIndex(Raster)
             IsSelected = _lstSelected(Index)
-            TotalItem = Count
             ' The flag goes before the list entry because ListIndex needs the raster still in
             ' the list to find its position.
             _lstSelected.RemoveAt(ListIndex(Raster))
@@ -96,9 +96,9 @@ Public Class CRasterCollecton
         Dim iCount As Integer, Index As Integer, TObject As CRaster, IsSelected As Boolean
         TObject = Item(Key)
         Try
+            iCount = Count
             Index = ListIndex(TObject)
             IsSelected = _lstSelected(Index)
-            iCount = Count
             If Not TObject Is Nothing Then
                 ' Same order as the other overload: the flag position is found while the item
                 ' is still listed.
@@ -198,7 +198,10 @@ Public Class CRasterCollecton
             Return List(Index)
         End Get
         Set(ByVal Value As CRaster)
+            ' The key table follows the list: the old item's key goes, the new item's comes.
+            _KeyHashTable.Remove(Item(Index).Key)
             List(Index) = Value
+            _KeyHashTable(Value.Key) = Value
         End Set
     End Property
 

@@ -46,10 +46,11 @@ Public Class CTCollecton(Of T)
     End Sub
 
     ''' <summary>
-    ''' Uses the keyless Remove, so any key entry for the item remains.
+    ''' Removes the entry at index itself, not the first equal one; any key entry for the item
+    ''' remains.
     ''' </summary>
     Public Sub RemoveAt(ByVal index As Integer)
-        Remove(Item(index))
+        List.RemoveAt(index)
     End Sub
 
     Default Public Property Item(ByVal Index As Integer) As T

@@ -174,6 +174,7 @@ Public Class frmImpProperty
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
                 strImpFiles = OpenFileDialog1.FileName
                 ImportRiverProperty(strImpFiles)
+                iReturn = UBound(RiverProperty)
 
                 If iReturn > 0 Then
                     Dim iIndex As Integer
@@ -312,7 +313,7 @@ Public Class frmImpProperty
                     .ColumnCount = 7
                     For iIndex = 0 To nLanduseProper - 1
                         .Rows(iIndex).Cells(0).Value = LanduseProper(iIndex).ID.ToString
-                        .Rows(iIndex).Cells(1).Value = LanduseProper(iIndex).Name.ToString
+                        .Rows(iIndex).Cells(1).Value = LanduseProper(iIndex).Name
                         .Rows(iIndex).Cells(2).Value = LanduseProper(iIndex).Fper.ToString
                         .Rows(iIndex).Cells(3).Value = LanduseProper(iIndex).Iu.ToString
                         .Rows(iIndex).Cells(4).Value = LanduseProper(iIndex).LAI.ToString
@@ -336,7 +337,7 @@ Public Class frmImpProperty
 
 
                 iLP_UB = .RowCount - 1
-                For Each row As DataGridViewRow In .Rows
+                For Each row As DataGridViewRow In .Rows.Cast(Of DataGridViewRow).ToList()
                     ' The new-row placeholder is kept even though its first cell is empty, because
                     ' the array size depends on it.
                     If row.Cells(0).Value Is Nothing And row.IsNewRow = False Then
@@ -484,7 +485,7 @@ Public Class frmImpProperty
             Dim nSP_UB As Integer, iIndex As Integer
             With DataGridView1
                 nSP_UB = .RowCount - 1
-                For Each row As DataGridViewRow In .Rows
+                For Each row As DataGridViewRow In .Rows.Cast(Of DataGridViewRow).ToList()
                     If row.Cells(0).Value Is Nothing And row.IsNewRow = False Then
                         nSP_UB -= 1
                         .Rows.Remove(row)
@@ -540,12 +541,11 @@ Public Class frmImpProperty
                     ImportSoiltypeProperty(strImpFiles, SoiltypeProperty, iReturn)
                     PutSoiltypePropertyIntoDataGrid(SoiltypeProperty)
                 Case eImportDataType.eRiverNet
-                    ImportLanduseProperty(strImpFiles, LanduseProperty, iReturn)
-                    PutLandusePropertyIntoDataGrid(LanduseProperty)
+                    ImportRiverProperty(strImpFiles)
             End Select
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, ex.Source)
         End Try
     End Sub
     ''' <summary>
@@ -767,7 +767,7 @@ Public Class frmImpProperty
 
     Private Sub CreateLanduseProperRaster(ByVal Cell() As Double, ByVal ID As Integer)
         Dim strKey As String, strFile As String, oRas As CRaster = New CRaster()
-        ' Any failure here is dropped, so the remaining parameters are still generated.
+        ' Any failure here is shown, and the remaining parameters are still generated.
         Try
             lblProcessInfo.Text = "正在生成属性数据 " & LUPropCnName(ID) & " ..."
             lblProcessInfo.Refresh()
@@ -797,7 +797,7 @@ Public Class frmImpProperty
             lblProcessInfo.Text = "属性数据 " & LUPropCnName(ID) & " 生成并保存成功！"
             lblProcessInfo.Refresh()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, ex.Source)
         End Try
     End Sub
 
@@ -931,11 +931,11 @@ Public Class frmImpProperty
                     LanduseDistribute(LanduseProperty)
             End Select
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, ex.Source)
         End Try
 
-        ' This cleanup sits after the Try block and always runs, because the Catch swallows
-        ' errors. The form is therefore re-enabled even when generation fails.
+        ' This cleanup sits after the Try block and always runs, because the Catch shows and
+        ' ends errors. The form is therefore re-enabled even when generation fails.
         lblProcessInfo.Text = "完成生成离散数据"
         lblProcessInfo.Refresh()
         lblProcessInfo.Text = ""

@@ -237,7 +237,9 @@ Public Class frmInitParameters
             End With
             ' This draws the bitmap once. The Paint handlers redraw from the same bitmaps whenever
             ' the boxes are repainted.
-            PictureBox1.CreateGraphics.DrawImage(bMap, 0, 0)
+            Using gr As Graphics = PictureBox1.CreateGraphics
+                gr.DrawImage(bMap, 0, 0)
+            End Using
             chart = New CChart
             With chart
                 .YUnit.Text = " "
@@ -253,7 +255,9 @@ Public Class frmInitParameters
                 .DrawCoordinate2(bMap1, nLoop)
                 .DrawDataLine2(bMap1, DetCoff, 1)
             End With
-            PictureBox2.CreateGraphics.DrawImage(bMap1, 0, 0)
+            Using gr As Graphics = PictureBox2.CreateGraphics
+                gr.DrawImage(bMap1, 0, 0)
+            End Using
 
             ''
             ''
@@ -270,7 +274,9 @@ Public Class frmInitParameters
                 .DrawDataLine2(bMap2, RelCoff, 1)
 
             End With
-            PictureBox3.CreateGraphics.DrawImage(bMap2, 0, 0)
+            Using gr As Graphics = PictureBox3.CreateGraphics
+                gr.DrawImage(bMap2, 0, 0)
+            End Using
             ''''
             chart = New CChart
             With chart
@@ -285,7 +291,9 @@ Public Class frmInitParameters
                 .DrawDataLine2(bMap3, RelErr, 1)
 
             End With
-            PictureBox4.CreateGraphics.DrawImage(bMap3, 0, 0)
+            Using gr As Graphics = PictureBox4.CreateGraphics
+                gr.DrawImage(bMap3, 0, 0)
+            End Using
 
             chart = New CChart
             With chart
@@ -300,7 +308,9 @@ Public Class frmInitParameters
                 .DrawDataLine2(bMap4, PeakErr, 1)
 
             End With
-            PictureBox5.CreateGraphics.DrawImage(bMap4, 0, 0)
+            Using gr As Graphics = PictureBox5.CreateGraphics
+                gr.DrawImage(bMap4, 0, 0)
+            End Using
             bRunning = False
             Label2.Visible = False
             Button3.Visible = True
@@ -354,7 +364,7 @@ Public Class frmInitParameters
         If Val(TextBox2.Text) < Val(TextBox1.Text) Then
             ' If the end value is below the start, it is raised just above the start so the range
             ' is not reversed.
-            TextBox2.Text = CDbl(TextBox1.Text) + 0.1
+            TextBox2.Text = Val(TextBox1.Text) + 0.1
         End If
     End Sub
 

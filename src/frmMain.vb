@@ -242,9 +242,8 @@ Public Class frmMain
         End If
         With frmSetResCell
             .StartPosition = FormStartPosition.CenterScreen
-            .ShowDialog()
-            ' This message is shown whenever the dialog closes, whatever the user chose in it.
-            MessageBox.Show("成功导入水库单元")
+            ' The message is shown only when the dialog closes through its OK button.
+            If .ShowDialog() = DialogResult.OK Then MessageBox.Show("成功导入水库单元")
         End With
 
     End Sub
@@ -373,7 +372,8 @@ Public Class frmMain
 
 
         Catch ex As Exception
-
+            ' The caller reports the failure and leaves the floods and the toolbar alone.
+            Throw
         End Try
 
     End Sub

@@ -100,7 +100,8 @@ Public Class frmRivProperty
         Dim i As Integer = ComboBox1.SelectedIndex
         ' SelectedIndex is -1 when nothing is selected.
         If i < 0 Then Exit Sub
-        If nCS > 0 Then
+        ' A reach listed by an earlier, larger import is no longer held.
+        If i < nCS Then
             With DataGridView1
                 .RowCount = 4
                 .ColumnCount = 2

@@ -23,6 +23,8 @@ Public Class frmSensChart
 
     Private Sub tlSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlSave.Click
         Dim strFN As String = Nothing
+        ' As in picChart_Paint, there is nothing to save until BMAP is set.
+        If BMAP Is Nothing Then Exit Sub
 
         With SaveFileDialog1
             .Filter = "JPEG(*.jpg)|*.jpg"

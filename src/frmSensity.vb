@@ -330,6 +330,7 @@ Public Class frmSensity
                 bRunning = False
                 Button3.Visible = True
                 Button1.Visible = True
+                Button1.Enabled = True
                 ProgressBar1.Visible = False
                 frmMain.tlProcessBar.Visible = False
                 frmMain.tlProcessLabel.Text = Nothing
@@ -438,7 +439,9 @@ Public Class frmSensity
                 End With
                 ' CreateGraphics draws once only. The Paint handlers redraw bMap1 to bMap4
                 ' whenever the boxes repaint.
-                PictureBox1.CreateGraphics.DrawImage(bMap1, 0, 0)
+                Using gr As Graphics = PictureBox1.CreateGraphics
+                    gr.DrawImage(bMap1, 0, 0)
+                End Using
 
 
                 mychart = New CChart
@@ -453,7 +456,9 @@ Public Class frmSensity
                     .DrawDataLine2(bMap2, RelCoff, 1)
 
                 End With
-                PictureBox2.CreateGraphics.DrawImage(bMap2, 0, 0)
+                Using gr As Graphics = PictureBox2.CreateGraphics
+                    gr.DrawImage(bMap2, 0, 0)
+                End Using
 
                 mychart = New CChart
                 With mychart
@@ -466,7 +471,9 @@ Public Class frmSensity
                     .DrawCoordinate2(bMap3, cntloop)
                     .DrawDataLine2(bMap3, RelErr, 1)
                 End With
-                PictureBox3.CreateGraphics.DrawImage(bMap3, 0, 0)
+                Using gr As Graphics = PictureBox3.CreateGraphics
+                    gr.DrawImage(bMap3, 0, 0)
+                End Using
 
                 mychart = New CChart
                 With mychart
@@ -480,7 +487,9 @@ Public Class frmSensity
                     .DrawDataLine2(bMap4, PeakErr, 1)
 
                 End With
-                PictureBox4.CreateGraphics.DrawImage(bMap4, 0, 0)
+                Using gr As Graphics = PictureBox4.CreateGraphics
+                    gr.DrawImage(bMap4, 0, 0)
+                End Using
                 msgText = "初始含水量分析计算结束" & vbCrLf & "本次计算时间从" & vbCrLf & startTime & "～" & Now() & vbCrLf & _
                          "共耗时：" & vbCrLf & DateDiff(DateInterval.Second, startTime, Now()) & " s" & vbCrLf & _
                          "---------------------------------------" & vbCrLf & _
@@ -506,6 +515,7 @@ Public Class frmSensity
             bRunning = False
             Button3.Visible = True
             Button1.Visible = True
+            Button1.Enabled = True
             ProgressBar1.Visible = False
             frmMain.tlProcessBar.Visible = False
             frmMain.tlProcessLabel.Text = Nothing
@@ -673,7 +683,9 @@ Public Class frmSensity
                 .DrawDataLine2(frmSChart.BMAP, i.Discharge, Discharge.ListIndex(i))
             Next
         End With
-        frmSChart.picChart.CreateGraphics.DrawImage(frmSChart.BMAP, 0, 0)
+        Using gr As Graphics = frmSChart.picChart.CreateGraphics
+            gr.DrawImage(frmSChart.BMAP, 0, 0)
+        End Using
         With frmSChart.DataGridView1
             .Rows.Clear()
             .RowCount = CountOfTime + 1

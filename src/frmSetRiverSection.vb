@@ -98,6 +98,7 @@ Public Class FrmSetRiverSection
         I = UBound(dblClass)
         If I > 9 Then
             MessageBox.Show("本系统只支持10级分类")
+            Exit Sub
         End If
         ' IDIndex becomes the first boundary above the new value; an equal boundary is rejected so
         ' that no class has zero width.
@@ -250,11 +251,12 @@ Public Class FrmSetRiverSection
         '判断数据格式是否正确
         Dim I As Integer
         Dim M As Integer
-        M = UBound(dblClass)
         I = 0
         Dim strFilePath As String = Nothing
         Dim IDindex As Integer
         Try
+            ' With no class table yet (no flow accumulation at Load), UBound fails into the Catch.
+            M = UBound(dblClass)
             ' A single class means no threshold has been added, so there is nothing to save.
             If M <= 1 Then
                 MessageBox.Show("尚未设置河道属性，请先设置河道属性", "保存提示")
@@ -289,6 +291,7 @@ Public Class FrmSetRiverSection
                 End If
             End With
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "保存提示")
         End Try
     End Sub
 
@@ -396,6 +399,7 @@ Public Class FrmSetRiverSection
                 End With
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "导入数据")
         End Try
 
     End Sub

@@ -44,13 +44,13 @@ Module modMethod
 
                 sIdx = strFileName.LastIndexOf("\")
                 eIdx = strFileName.LastIndexOf(".")
-                If sIdx >= 0 And eIdx > 0 Then
+                If sIdx >= 0 And eIdx > sIdx Then
                     If Type = 0 Then
                         Return strFileName.Substring(sIdx + 1, eIdx - sIdx - 1)
                     Else
                         Return strFileName.Substring(sIdx + 1)
                     End If
-                ElseIf eIdx <= 0 Then
+                ElseIf eIdx <= sIdx Then
                     Return strFileName.Substring(sIdx + 1)
                 Else
                     ' A dot with no backslash returns the input unchanged, whatever Type is.
@@ -209,6 +209,8 @@ Module modMethod
             strOut = strIn.Split("|".ToString)
 
         Catch ex As Exception
+            ' No line (Nothing) leaves no tokens, so no earlier line's tokens are read again.
+            strOut = Nothing
             MessageBox.Show("Exception Source:" + ex.Source + vbCrLf + "Exception Message:" + ex.Message + vbCrLf, "错误消息")
         End Try
     End Sub
@@ -671,15 +673,16 @@ ByVal lpFileName As String) As Integer
         For Each inmomodel As String In contArry
             If worker.CancellationPending Then
                 e.Cancel = True
+                Exit For
             End If
             Select Case UCase(inmomodel)
 
                 Case UCase("Flood")
                     ' Every section loader reads the file given as the worker's argument, not
                     ' IniFileName.
-                    GetFlood(e.Argument, worker, e)
+                    If GetFlood(e.Argument, worker, e) < 0 Then Return -1
                 Case UCase("Raster")
-                    GetRaster(e.Argument, worker, e)
+                    If GetRaster(e.Argument, worker, e) < 0 Then Return -1
                 Case UCase("RainGauge")
                     GetRaingauge(e.Argument, worker, e)
                 Case UCase("ObservePoint")
@@ -821,7 +824,7 @@ ByVal lpFileName As String) As Integer
                 worker.ReportProgress(CInt(nowPercentValue))
             Next
         Catch ex As Exception
-
+            Return -1
         End Try
 
     End Function
@@ -1193,8 +1196,8 @@ ByVal lpFileName As String) As Integer
 
         Dim r As Integer
         Dim RGcnt As Integer = RainGauge.Count
-        Dim cTemp() As Integer = New Integer(20) {}
-        Dim rTemp() As Integer = New Integer(20) {}
+        Dim cTemp() As Integer = New Integer(RGcnt) {}
+        Dim rTemp() As Integer = New Integer(RGcnt) {}
         Dim nowRaster As CRaster
         Dim dist As Double
         Dim SUMdist As Double
@@ -1239,7 +1242,7 @@ ByVal lpFileName As String) As Integer
                             End If
                         Next i
 
-                        If SUMdist >= 0 Then
+                        If SUMdist > 0 Then
                             grdPrecip(c + r * Gridinfo.ncols) = SUMPD / SUMdist
                         Else
                             grdPrecip(c + r * Gridinfo.ncols) = 0
@@ -1249,10 +1252,11 @@ ByVal lpFileName As String) As Integer
             Next r
 
             ' After the sweep, each cell that holds a gauge is overwritten with that gauge's own
-            ' reading for this step.
+            ' reading for this step. A gauge outside the grid holds no cell.
             For i As Integer = 0 To RGcnt - 1
-                Call Gridxy2cr(RainGauge(i).Pos.X, RainGauge(i).Pos.Y, cTemp(i), rTemp(i))
-                grdPrecip(cTemp(i) - 1 + (rTemp(i) - 1) * Gridinfo.ncols) = aryPrecipValue(rainDate - 1, i)
+                If Gridxy2cr(RainGauge(i).Pos.X, RainGauge(i).Pos.Y, cTemp(i), rTemp(i)) > 0 Then
+                    grdPrecip(cTemp(i) - 1 + (rTemp(i) - 1) * Gridinfo.ncols) = aryPrecipValue(rainDate - 1, i)
+                End If
             Next
             nowRaster.Import(grdPrecip)
             nowRaster.Export(SavePath + Format(rainDate, "00#") + ".asc")
@@ -1281,11 +1285,10 @@ ByVal lpFileName As String) As Integer
     End Function
 
     Private Function Gridxy2cr(ByVal x As Double, ByVal y As Double, ByRef c As Integer, ByRef r As Integer) As Integer
-        ' CInt rounds to the nearest integer rather than truncating, so the offset is rounded
-        ' before the 1-based shift.
-        c = CInt((x - Gridinfo.xllcorner) / Gridinfo.cellsize) + 1
-        r = Gridinfo.nrows - CInt((y - Gridinfo.yllcorner) / Gridinfo.cellsize)
-        If c < 1 And r < 1 And c > Gridinfo.ncols And r > Gridinfo.nrows Then
+        ' Int truncates the offset to the cell that holds the point before the 1-based shift.
+        c = Int((x - Gridinfo.xllcorner) / Gridinfo.cellsize) + 1
+        r = Gridinfo.nrows - Int((y - Gridinfo.yllcorner) / Gridinfo.cellsize)
+        If c < 1 Or r < 1 Or c > Gridinfo.ncols Or r > Gridinfo.nrows Then
             c = 0
             r = 0
             Return -1

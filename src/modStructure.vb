@@ -239,7 +239,7 @@ Module modStructure
             Dim i As Integer
             ' StationID is used directly as the array index into Rains and is not looked up by
             ' stID. For a too-large ID a message box is shown and 0 is returned.
-            If _CountOfRains < StationID Then
+            If _CountOfRains <= StationID Then
                 MessageBox.Show("输入的雨量站号大于当前雨量站数，请重新输入", "错误信息")
                 Exit Function
             End If
@@ -290,7 +290,7 @@ Module modStructure
             Dim i As Integer
             ' Same index rule as MaxRainValue(StationID): a too-large ID shows a message and
             ' returns 0.
-            If _CountOfRains < StationID Then
+            If _CountOfRains <= StationID Then
                 MessageBox.Show("输入的雨量站号大于当前雨量站数，请重新输入", "错误信息")
                 Exit Function
             End If
@@ -357,7 +357,7 @@ Module modStructure
             Dim i As Integer
             ' StationID is the array index into Rains. On a too-large ID the caller's array is
             ' left as it was.
-            If _CountOfRains < StationID Then
+            If _CountOfRains <= StationID Then
                 MessageBox.Show("输入的雨量站号大于当前雨量站数，请重新输入", "错误信息")
                 Exit Sub
             End If
@@ -370,7 +370,7 @@ Module modStructure
         End Sub
         Sub ExportRain(ByVal StationID As Integer, ByRef OutRain() As Single)
             Dim i As Integer
-            If _CountOfRains < StationID Then
+            If _CountOfRains <= StationID Then
                 MessageBox.Show("输入的雨量站号大于当前雨量站数，请重新输入", "错误信息")
                 Exit Sub
             End If
@@ -479,7 +479,8 @@ Module modStructure
                 ReDim subItems(0)
                 While Not objReader.EndOfStream
                     stringValue = Trim(objReader.ReadLine)
-                    If Not stringValue Is Nothing Then
+                    ' A blank line holds no value and is skipped.
+                    If stringValue <> "" Then
                         ' The array grows by one slot per data line, so after import it holds
                         ' exactly CountofSections entries, one fewer than the setter allocates.
                         ' For example, a header and 48 rows give Discharge(0..47) and a count of

@@ -35,6 +35,38 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub RiverSectionRefusesAnEleventhClassAndReportsWhatFails()
+        Dim main As New frmMain
+        ChooseWorkspace(main)
+        Using d As New Driver
+            ' No flow accumulation yet: saving the classes is reported, not thrown.
+            Dim bare As New FrmSetRiverSection
+            bare.Show()
+            Driver.Click(bare.btnExp)
+            Assert.Equal(2, d.Messages.Count)
+            bare.Close()
+        End Using
+        ImportGrids(main)
+        Dim form As New FrmSetRiverSection
+        form.Show()
+        Using d As New Driver
+            For Each t As Double In {2, 3, 4, 5, 6, 7, 8, 9, 10, 10.5}
+                form.txtSectionValue.Text = t.ToString
+                Driver.Click(form.btnAdd)
+            Next
+            Assert.Equal({"本系统只支持10级分类"}, d.Messages)
+            Assert.Equal(11, form.DataGridView1.RowCount)
+            ' A table file cut short is reported.
+            Dim table As String = Path.Combine(NewFolder(), "sections.txt")
+            File.WriteAllLines(table, {"3", "ID Class SepValue", "0"})
+            d.Paths.Enqueue(table)
+            Driver.Click(form.btnImp)
+            Assert.Equal(3, d.Messages.Count)
+        End Using
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub ReservoirThresholdRewritesTheReservoirGrid()
         Dim main As New frmMain
         Dim ws As String = ChooseWorkspace(main)

@@ -38,6 +38,12 @@ Public Class ImportTests
         Assert.Equal("坡度", colRaster.Item("Slope").CRasterName)
         Assert.False(File.Exists(Path.Combine(ws, "Parameter", "paraSlope.asc")))
         Assert.Equal(header, Gridinfo)
+        ' A fractional cell size is kept.
+        Dim fine As String = Path.Combine(ws, "grids", "fine.asc")
+        File.WriteAllText(fine, File.ReadAllText(grid).Replace("cellsize 100", "cellsize 0.25"))
+        Dim fineRaster As New CRaster
+        fineRaster.Import(fine)
+        Assert.Equal(0.25, fineRaster.Cellsize)
         ' Copy only: the file arrives, and a key not held yet stays out of colRaster.
         Assert.Equal(0, ImportCRaster(Path.Combine(ws, "grids", "flowdir.asc"), "FlowDirection", eImportRaster.eCopyNotImport, "流向"))
         Assert.True(File.Exists(Path.Combine(ws, "Parameter", "paraFlowDirection.asc")))

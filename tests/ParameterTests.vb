@@ -30,6 +30,13 @@ Public Class ParameterTests
             Driver.Click(form.btnImp)
             Assert.Equal("0.5", CStr(grid.Rows(1).Cells(2).Value))
             Driver.Click(form.btnDistribute)
+            ' A class saved with no name is shown again.
+            Dim before As Integer = d.Messages.Count
+            grid.Rows(1).Cells(1).Value = Nothing
+            Driver.Click(form.cmnuSaveEdit)
+            Driver.Click(form.cmnuAdd)
+            Assert.Equal(before, d.Messages.Count)
+            Assert.Equal({"1", "2"}, {grid.Rows(0).Cells(0).Value, grid.Rows(1).Cells(0).Value})
         End Using
         Assert.True(File.Exists(table))
         ' Land use -9999 1 1 2 / 1 1 2 2 / 1 2 2 2: Fper 0.8 for class 1, 0.5 for class 2.
@@ -44,12 +51,30 @@ Public Class ParameterTests
     End Sub
 
     <Fact>
+    Public Sub RiverTableIsReadAndShown()
+        Dim river As String = TempFile(".txt")
+        File.WriteAllLines(river, {"2", "ID|Width|SSlope|BSlope", "1|10|45|0.5", "2|20|30|0.2"})
+        Dim form As New frmImpProperty
+        Using d As New Driver
+            d.Paths.Enqueue(river)
+            form.SetControl(frmImpProperty.eImportDataType.eRiverNet)
+        End Using
+        Assert.Equal(2, form.ComboBox1.Items.Count)
+        Assert.Equal("10", CStr(form.DataGridView1.Rows(1).Cells(1).Value))
+    End Sub
+
+    <Fact>
     Public Sub InitialSoilWaterRunsOnANewWorkspaceAndOffersItsResults()
         Dim ws As String = PreparedWorkspace()
         Assert.False(File.Exists(Path.Combine(ws, "lms.config")))
         Dim saved As Single = InitSW
         Dim form As New frmInitParameters
         form.Show()
+        ' A start with text after its number still raises an end below it.
+        form.TextBox1.Text = "30x"
+        form.TextBox2.Text = "10"
+        form.TextBox1.GetType().GetMethod("OnLostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.TextBox1, {EventArgs.Empty})
+        Assert.Equal("30.1", form.TextBox2.Text)
         form.TextBox1.Text = "20"
         form.TextBox2.Text = "80"
         form.NumericUpDown1.Value = 2
@@ -131,6 +156,11 @@ Public Class ParameterTests
             Assert.All(files, Sub(f) Assert.True(New FileInfo(f).Length > 0, f))
             Assert.Equal(3, File.ReadAllLines(files(2)).Count(Function(l) l.Trim() <> ""))
             form.Close()
+            ' A chart window with no picture yet saves nothing.
+            Dim empty As String = TempFile(".jpg")
+            d.Paths.Enqueue(empty)
+            Driver.Click(New frmSensChart().tlSave)
+            Assert.False(File.Exists(empty))
         End Using
     End Sub
 

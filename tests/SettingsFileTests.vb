@@ -24,6 +24,21 @@ Public Class SettingsFileTests
         Assert.DoesNotContain("paraManning=", IO.File.ReadAllText(file))
         loaded.LoadConfig()
         Assert.Equal("", loaded.paramManning)
+
+        ' A new settings object has no rain entries yet; the model settings are still saved.
+        Dim bare As New CFilesConfig With {.filename = Path.Combine(NewFolder(), "lms.config"), .Time_Delta = "15"}
+        bare.SaveConfig()
+        loaded.filename = bare.filename
+        loaded.LoadConfig()
+        Assert.Equal("15", loaded.Time_Delta)
+
+        ' The model settings keep a changed K, also when no rain count was set.
+        Dim model As New CModelConfig With {.FileName = Path.Combine(NewFolder(), "model.config")}
+        model.K.KeyValue = "0.9"
+        model.SaveConfig()
+        Dim modelBack As New CModelConfig With {.FileName = model.FileName}
+        modelBack.LoadConfig()
+        Assert.Equal("0.9", modelBack.K.KeyValue)
     End Sub
 
     <Fact>
