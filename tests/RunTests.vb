@@ -17,6 +17,14 @@ Public Class RunTests
         Dim shown = form.DataGridView1.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray()
         Assert.Equal({"0.2", Format(sim.Max(), "0.0"), Format(DetermCoff(obs, sim), "0.0") & "%", Format(RelaCoff(obs, sim), "0.0") & "%",
                       Format(RelaError(obs, sim), "0.0") & "%", Format(PeakRErr(obs, sim), "0.0") & "%"}, shown)
+        ' Steeper channel sides (60 degrees for 30) change the run.
+        Dim sides As String = Path.Combine(ws, "Parameter", "paraSideSlope.asc")
+        Dim lines = File.ReadAllLines(sides)
+        File.WriteAllLines(sides, lines.Take(6).Concat(lines.Skip(6).Select(Function(l) l.Replace("30", "60"))))
+        Using d As New Driver
+            Driver.Click(form.Button1)
+        End Using
+        Assert.NotEqual(sim, File.ReadAllLines(result).Skip(1).Select(Function(l) Single.Parse(l.Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries)(0))))
         form.Close()
     End Sub
 
