@@ -161,10 +161,10 @@ Public Class CChart
                                         New PointF(ptCenter.X + 8, ptCenter.X)}
             gra.DrawLine(Pens.Black, Margin, mHeight, mWidth + 45, mHeight)
             gra.DrawPolygon(Pens.Black, ptsY)
-            gra.FillPolygon(New System.Drawing.SolidBrush(System.Drawing.Color.Black), ptsY)
+            gra.FillPolygon(Brushes.Black, ptsY)
             gra.DrawLine(Pens.Black, ptCenter.X, ptCenter.Y, ptCenter.X, ptCenter.X)
             gra.DrawPolygon(Pens.Black, ptsX)
-            gra.FillPolygon(New System.Drawing.SolidBrush(System.Drawing.Color.Black), ptsX)
+            gra.FillPolygon(Brushes.Black, ptsX)
 
             gra.DrawString(YUnit.Text, YUnit.Font, YUnit.Brush, New PointF(0, 7))
             ' Int floors, so Yn = 45 gives 9 and ticks are drawn at 1, 10, 19, 28 and 37.
@@ -238,10 +238,10 @@ Public Class CChart
                                         New PointF(ptCenter.X + 8, ptCenter.X)}
             gra.DrawLine(Pens.Black, Margin, mHeight, mWidth + 45, mHeight)
             gra.DrawPolygon(Pens.Black, ptsY)
-            gra.FillPolygon(New System.Drawing.SolidBrush(System.Drawing.Color.Black), ptsY)
+            gra.FillPolygon(Brushes.Black, ptsY)
             gra.DrawLine(Pens.Black, ptCenter.X, ptCenter.Y, ptCenter.X, ptCenter.X)
             gra.DrawPolygon(Pens.Black, ptsX)
-            gra.FillPolygon(New System.Drawing.SolidBrush(System.Drawing.Color.Black), ptsX)
+            gra.FillPolygon(Brushes.Black, ptsX)
 
             gra.DrawString(YUnit.Text, YUnit.Font, YUnit.Brush, New PointF(0, 7))
             Dim Interval As Single = Int(10 / YItemCount + 0.5)
@@ -273,7 +273,7 @@ Public Class CChart
     Private Sub drawPolyline(ByVal g As Graphics, ByVal cpt As PointF, ByVal d() As Single, ByVal i As Integer, ByVal p As Pen, Optional ByVal DrawText As Boolean = False, Optional ByVal Interval As Integer = 15)
         If i Mod Interval = 0 Then
             g.DrawEllipse(Pens.PowderBlue, cpt.X + i * delX - 1.5F, cpt.Y - d(i - 1) * MaxH / maxY - 1.5F, 3, 3)
-            g.FillEllipse(New System.Drawing.SolidBrush(System.Drawing.Color.Black), cpt.X + i * delX - 1.5F, cpt.Y - d(i - 1) * MaxH / maxY - 1.5F, 3, 3)
+            g.FillEllipse(Brushes.Black, cpt.X + i * delX - 1.5F, cpt.Y - d(i - 1) * MaxH / maxY - 1.5F, 3, 3)
             If DrawText Then g.DrawString(d(i - 1).ToString, New Font("宋体", 9), Brushes.Black, New PointF(cpt.X + i * delX, cpt.Y - d(i - 1) * MaxH / maxY))
         End If
 
@@ -286,7 +286,7 @@ Public Class CChart
     Private Sub drawPolyline2(ByVal g As Graphics, ByVal cpt As PointF, ByVal d() As Single, ByVal i As Integer, ByVal p As Pen, Optional ByVal DrawText As Boolean = False, Optional ByVal Interval As Integer = 15)
         If i Mod Interval = 0 Then
             g.DrawEllipse(Pens.PowderBlue, cpt.X + i * delX - 1.5F, cpt.Y - (d(i - 1) - Minimum) * DelH - 1.5F, 3, 3)
-            g.FillEllipse(New System.Drawing.SolidBrush(System.Drawing.Color.Black), cpt.X + i * delX - 1.5F, cpt.Y - (d(i - 1) - Minimum) * DelH - 1.5F, 3, 3)
+            g.FillEllipse(Brushes.Black, cpt.X + i * delX - 1.5F, cpt.Y - (d(i - 1) - Minimum) * DelH - 1.5F, 3, 3)
             If DrawText Then g.DrawString(d(i - 1).ToString, New Font("宋体", 9), Brushes.Black, New PointF(cpt.X + i * delX, cpt.Y - (d(i - 1) - Minimum) * DelH))
         End If
 
