@@ -883,7 +883,7 @@ Public Class CModel
                 grdChanH(y * ncols + x) = p1 + Math.Sqrt(p2 + p3 * alpha * power(grdFlowQ(y * ncols + x) + 0.01, m)) '加0.01可以防止水深太小，如长宽为1米的水槽，内部水流根本不会连续
             End If
             '水流下传处理  连接相同子流域单元处理过程-===========================================================================================
-            dir = nextCell(grdFlowDir(y * ncols + x), x + 1, y + 1, downX, downY)
+            ' dir, downX and downY still hold this cell's downstream cell from the slope term above.
             If dir = 1 Then                '确定单元的下游是一个单元，流量下传
                 If subid = grdSubbasin((downY - 1) * ncols + (downX - 1)) Then               '下游单元与当前单元属于相同的子流域
                     grdQin((downY - 1) * ncols + (downX - 1)) += grdFlowQ(y * ncols + x)

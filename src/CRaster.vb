@@ -392,7 +392,7 @@ Public Class CRaster
     End Sub
 
     Public Sub Draw(ByRef g As Graphics, imgLeft As Double, imgTop As Double, imgRight As Double, imgButtom As Double, Optional mapScale As Double = 1)
-        Dim brush As Brush = New SolidBrush(Color.Red)
+        Dim brush As New SolidBrush(Color.Red)
         Dim DrawX As Integer, DrawY As Integer
         Dim tmpLeft As Integer, tmpTop As Integer, tmpRight As Integer, tmpButtom As Integer
         Dim index As Long
@@ -429,8 +429,8 @@ Public Class CRaster
                     ' _colorMap must already cover every cell, via SetDefaultColor or
                     ' ImportColorRamp.
                     If _dblCellValue(index) <> _dblNoValue Then
-                        brush.Dispose()
-                        brush = New SolidBrush(_colorMap(index))
+                        ' One brush serves every cell: only its colour changes.
+                        brush.Color = _colorMap(index)
                         ' Each cell is one page unit square, so PageScale alone sets its size
                         ' on screen.
                         g.FillRectangle(brush, DrawX, DrawY, 1, 1)
@@ -454,7 +454,7 @@ Public Class CRaster
 
     Public Sub Draw(ByRef g As Graphics, pWidth As Integer, pHeight As Integer)
         Dim dblOffx As Single, dblOffy As Single
-        Dim brush As Brush = New SolidBrush(Color.Red)
+        Dim brush As New SolidBrush(Color.Red)
         Dim DrawX As Integer, DrawY As Integer
         Dim index As Long
         Try
@@ -466,8 +466,8 @@ Public Class CRaster
                 For DrawX = 0 To _nCols - 1
                     index = DrawY * _nCols + DrawX
                     If _dblCellValue(index) <> _dblNoValue Then
-                        brush.Dispose()
-                        brush = New SolidBrush(_colorMap(index))
+                        ' One brush serves every cell: only its colour changes.
+                        brush.Color = _colorMap(index)
                         g.FillRectangle(brush, DrawX, DrawY, 1, 1)
                     End If
 
