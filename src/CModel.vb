@@ -1337,13 +1337,13 @@ Public Class CModel
         ' Diagonal codes scale the step by 1.414 and cardinal codes by 1. For any other code,
         ' length is left as passed in.
         Select Case dir
-            Case 1
+            Case east
                 length = 1
-            Case 2
+            Case seast
                 length = 1.414
-            Case 4
+            Case south
                 length = 1
-            Case 8
+            Case wsouth
                 length = 1.414
             Case west
                 length = 1
@@ -1366,17 +1366,17 @@ Public Class CModel
             Return -1
         End If
         Select Case dir
-            Case 1
+            Case east
                 'East, look at right
                 cc = c + 1
                 rr = r
-            Case 2
+            Case seast
                 cc = c + 1
                 rr = r + 1
-            Case 4
+            Case south
                 cc = c
                 rr = r + 1
-            Case 8
+            Case wsouth
                 cc = c - 1
                 rr = r + 1
             Case west
@@ -1410,56 +1410,56 @@ Public Class CModel
         Dim num As Integer = 0
 
         If c <> Gridinfo.ncols Then
-            If grdDirect(Gridinfo.ncols * (r - 1) + c) = 16 Then                           'look west cell
+            If grdDirect(Gridinfo.ncols * (r - 1) + c) = west Then                           'look west cell
                 num += 1
                 cc(num - 1) = c + 1
                 rr(num - 1) = r
             End If
         End If
         If (c <> Gridinfo.ncols) And (r <> Gridinfo.nrows) Then
-            If grdDirect(Gridinfo.ncols * r + c) = 32 Then                               'look Northwest cell
+            If grdDirect(Gridinfo.ncols * r + c) = wnorth Then                               'look Northwest cell
                 num += 1
                 cc(num - 1) = c + 1
                 rr(num - 1) = r + 1
             End If
         End If
         If r <> Gridinfo.nrows Then
-            If grdDirect(Gridinfo.ncols * r + c - 1) = 64 Then                           'look North cell
+            If grdDirect(Gridinfo.ncols * r + c - 1) = north Then                           'look North cell
                 num += 1
                 cc(num - 1) = c
                 rr(num - 1) = r + 1
             End If
         End If
         If (r <> Gridinfo.nrows) And (c <> 1) Then
-            If grdDirect(Gridinfo.ncols * r + c - 2) = 128 Then                          'look Northeast cell
+            If grdDirect(Gridinfo.ncols * r + c - 2) = neast Then                          'look Northeast cell
                 num += 1
                 cc(num - 1) = c - 1
                 rr(num - 1) = r + 1
             End If
         End If
         If c <> 1 Then
-            If grdDirect(Gridinfo.ncols * (r - 1) + c - 2) = 1 Then                      'loop for EAST cell
+            If grdDirect(Gridinfo.ncols * (r - 1) + c - 2) = east Then                      'loop for EAST cell
                 num += 1
                 cc(num - 1) = c - 1
                 rr(num - 1) = r
             End If
         End If
         If (c <> 1) And (r <> 1) Then
-            If grdDirect(Gridinfo.ncols * (r - 2) + c - 2) = 2 Then                      'loop for Southeast cell
+            If grdDirect(Gridinfo.ncols * (r - 2) + c - 2) = seast Then                      'loop for Southeast cell
                 num += 1
                 cc(num - 1) = c - 1
                 rr(num - 1) = r - 1
             End If
         End If
         If r <> 1 Then                                                                   'loop for South cell
-            If grdDirect(Gridinfo.ncols * (r - 2) + c - 1) = 4 Then
+            If grdDirect(Gridinfo.ncols * (r - 2) + c - 1) = south Then
                 num += 1
                 cc(num - 1) = c
                 rr(num - 1) = r - 1
             End If
         End If
         If (c <> Gridinfo.ncols) And (r <> 1) Then                                       'loop for Southwest cell
-            If grdDirect(Gridinfo.ncols * (r - 2) + c) = 8 Then
+            If grdDirect(Gridinfo.ncols * (r - 2) + c) = wsouth Then
                 num += 1
                 cc(num - 1) = c + 1
                 rr(num - 1) = r - 1
