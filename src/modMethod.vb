@@ -471,23 +471,23 @@ ByVal lpFileName As String) As Integer
                 ' radar. For example, nearest plus kriging is stored as 5. 100 means none of them
                 ' is set.
                 If nowFlood.IsNeareastInterpolate Then
-                    nowCount += 1
+                    nowCount += cFloodRecord.eInterpolateType.eNearestInterpolate
                 End If
 
                 If nowFlood.IsInverDistInterpolate Then
-                    nowCount += 2
+                    nowCount += cFloodRecord.eInterpolateType.eInverDistInterpolate
                 End If
 
                 If nowFlood.IsKrigingInterpolate Then
-                    nowCount += 4
+                    nowCount += cFloodRecord.eInterpolateType.eKrigingInterpolate
                 End If
 
                 If nowFlood.IsRadarEstimatePrecipitation Then
-                    nowCount += 8
+                    nowCount += cFloodRecord.eInterpolateType.eRadarEstimatePrecipitation
                 End If
 
                 If nowCount = 0 Then
-                    nowCount = 100
+                    nowCount = cFloodRecord.eInterpolateType.eNotInterpoltate
                 End If
 
                 GetOrWriteIniFileString(IniFileName, SessionKey, "InterpolateType", nowCount.ToString, eAccessMode.WriteProfileString)
