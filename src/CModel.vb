@@ -427,7 +427,7 @@ Public Class CModel
             Call Import(lstrInput, grdSideSlope)
 
             ' 河道类型参数获取
-            Call channeltpye()
+            Call channelType()
             '  初始化单元
             numCell = Gridinfo.ncols * Gridinfo.nrows
             For i As Integer = 0 To numCell - 1
@@ -477,7 +477,7 @@ Public Class CModel
             ReDim obsDischarge(num_TSstep)
             For ts = 0 To num_TSstep - 1
                 Input(Textfile, strDate)
-                Call ReplaceBrank(strDate, basePrecipValues)
+                Call ReplaceBlank(strDate, basePrecipValues)
                 obsDischarge(ts) = Val(basePrecipValues(1))
             Next
             FileClose(Textfile)
@@ -569,22 +569,22 @@ Public Class CModel
             strRecordLine = Nothing
             I = 1
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.ncols = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.nrows = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.xllcorner = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.yllcorner = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.cellsize = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.NODATA_value = CInt(strData(I))
             ' The array has ncols*nrows+1 slots, and the last slot is never filled.
             ReDim grd(Gridinfo.ncols * Gridinfo.nrows)
@@ -607,7 +607,7 @@ Public Class CModel
     End Sub
 
     ''' <summary>分隔字符串</summary>
-    Private Sub ReplaceBrank(ByVal strIn As String, ByRef strOut() As String)
+    Private Sub ReplaceBlank(ByVal strIn As String, ByRef strOut() As String)
         ' Splits a record on blanks. NUL, tab and CR/LF become spaces, space runs collapse to
         ' one, and the text is cut on single spaces. "ncols   120" becomes {"ncols", "120"}. A
         ' leading space yields an empty first token and shifts every value one place right.
@@ -709,7 +709,7 @@ Public Class CModel
             w = grdChannelParam2(y * ncols + x)
             h = grdChannelParam3(y * ncols + x)
             ' u is the wetted perimeter of the trapezoidal section, found from the area
-            ' alpha*Q^m given by the previous alpha (0.02 on the first pass). See channeltpye
+            ' alpha*Q^m given by the previous alpha (0.02 on the first pass). See channelType
             ' for the derivation. The +0.001 keeps u away from zero for an empty channel.
             u = lnkW + Math.Sqrt(w + h * alpha * power(grdFlowQ(y * ncols + x) + 0.001, m))  '加0.001可以防止u太小接近0.导致上一时段的水量异常大
             ' Manning in kinematic form: A = (n*P^(2/3)/sqrt(S))^0.6 * Q^0.6. Dividing by 3600
@@ -828,7 +828,7 @@ Public Class CModel
             p1 = grdChannelParam1(y * ncols + x)
             p2 = grdChannelParam2(y * ncols + x)
             p3 = grdChannelParam3(y * ncols + x)
-            ' A value below -999 means channeltpye found NODATA bottom width for a cell that
+            ' A value below -999 means channelType found NODATA bottom width for a cell that
             ' the accumulation threshold treats as channel. End stops the whole application,
             ' not just this run.
             If grdChannelParam1(y * ncols + x) < -999 Then
@@ -1011,7 +1011,7 @@ Public Class CModel
 
 
     ''' <summary>获取河道类型</summary>
-    Private Sub channeltpye()
+    Private Sub channelType()
         ' Derives per-cell trapezoid parameters from bottom width, side slope and bed slope.
         ' It converts grdSideSlope and grdBottomSlope in place, so it must run exactly once
         ' after import. Cells with NODATA bottom width get NODATA in all six parameters.
@@ -1307,22 +1307,22 @@ Public Class CModel
             ReDim strData(0)
             FileSystem.FileOpen(GridFileHandle, FilName, OpenMode.Input, OpenAccess.Read)
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.ncols = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.nrows = CInt(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.xllcorner = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.yllcorner = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.cellsize = CDbl(strData(I))
             FileSystem.Input(GridFileHandle, strRecordLine)
-            Call ReplaceBrank(strRecordLine, strData)
+            Call ReplaceBlank(strRecordLine, strData)
             Gridinfo.NODATA_value = CInt(strData(I))
         Catch ex As Exception
             MessageBox.Show("Exception Source:" & ex.Source & vbNewLine & "Exception Message:" & ex.Message & vbNewLine, "错误消息")

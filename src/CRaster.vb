@@ -371,7 +371,7 @@ Public Class CRaster
         Return 1
     End Function
 
-    Private Sub ReplaceBrank(ByVal strIn As String, ByRef strOut() As String)
+    Private Sub ReplaceBlank(ByVal strIn As String, ByRef strOut() As String)
         Try
             strIn = Trim(strIn)
             strIn = strIn.Replace(vbNullChar.ToString, " ".ToString)
@@ -391,17 +391,17 @@ Public Class CRaster
         End Try
     End Sub
 
-    Public Sub Draw(ByRef g As Graphics, imgLeft As Double, imgTop As Double, imgRight As Double, imgButtom As Double, Optional mapScale As Double = 1)
+    Public Sub Draw(ByRef g As Graphics, imgLeft As Double, imgTop As Double, imgRight As Double, imgBottom As Double, Optional mapScale As Double = 1)
         Dim brush As New SolidBrush(Color.Red)
         Dim DrawX As Integer, DrawY As Integer
-        Dim tmpLeft As Integer, tmpTop As Integer, tmpRight As Integer, tmpButtom As Integer
+        Dim tmpLeft As Integer, tmpTop As Integer, tmpRight As Integer, tmpBottom As Integer
         Dim index As Long
 
         Try
             g.PageUnit = GraphicsUnit.Pixel
             g.PageScale = mapScale
 
-            ' imgLeft to imgButtom are cell indices. The range gains one cell on each side and
+            ' imgLeft to imgBottom are cell indices. The range gains one cell on each side and
             ' is clamped to the grid: with nCols 100, 5..20 becomes 4..21.
             If imgLeft > 0 And imgLeft < _nCols - 1 Then
                 tmpLeft = imgLeft - 1
@@ -418,12 +418,12 @@ Public Class CRaster
             Else : tmpTop = 0
             End If
 
-            If imgButtom < _nRows - 1 Then
-                tmpButtom = imgButtom + 1
-            Else : tmpButtom = _nRows - 1
+            If imgBottom < _nRows - 1 Then
+                tmpBottom = imgBottom + 1
+            Else : tmpBottom = _nRows - 1
             End If
 
-            For DrawY = tmpTop To tmpButtom
+            For DrawY = tmpTop To tmpBottom
                 For DrawX = tmpLeft To tmpRight
                     index = DrawY * _nCols + DrawX
                     ' _colorMap must already cover every cell, via SetDefaultColor or
@@ -458,7 +458,7 @@ Public Class CRaster
         Dim DrawX As Integer, DrawY As Integer
         Dim index As Long
         Try
-            SetTranfer(g, pWidth, pHeight, dblOffx, dblOffy)
+            SetTransfer(g, pWidth, pHeight, dblOffx, dblOffy)
             g.TranslateTransform(dblOffx, dblOffy)
             ' The whole canvas is cleared, so this overload always redraws the full grid.
             g.Clear(Color.White)
@@ -486,7 +486,7 @@ Public Class CRaster
         End Try
     End Sub
 
-    Private Function SetTranfer(ByVal g As Graphics, ByVal pwidth As Single, ByVal pheight As Single, ByRef dblOffx As Single, ByRef dblOffy As Single) As Long
+    Private Function SetTransfer(ByVal g As Graphics, ByVal pwidth As Single, ByVal pheight As Single, ByRef dblOffx As Single, ByRef dblOffy As Single) As Long
         Try
             Dim ScaleX As Double
             Dim ScaleY As Double
@@ -512,7 +512,7 @@ Public Class CRaster
                 dblOffx = 0
             End If
 
-            SetTranfer = 1
+            SetTransfer = 1
         Catch ex As Exception
             MessageBox.Show("Exception Source:SetTranfer" & _
                                     "Exception Message:" & ex.Message & _

@@ -23,7 +23,7 @@ Public Class frmFloodSimulate
         IPTypes.Clear()
         If SelectedIndex < 0 OrElse Not Flood(SelectedIndex).IsInterpolate Then Exit Sub
         With Flood(SelectedIndex)
-            If .IsNeareastInterpolate Then ComboBox2.Items.Add("泰森多边形插值雨量") : IPTypes.Add(1)
+            If .IsNearestInterpolate Then ComboBox2.Items.Add("泰森多边形插值雨量") : IPTypes.Add(1)
             If .IsInverDistInterpolate Then ComboBox2.Items.Add("反距离权重插值雨量") : IPTypes.Add(2)
             If .IsKrigingInterpolate Then ComboBox2.Items.Add("克里金插值雨量") : IPTypes.Add(3)
             If .IsRadarEstimatePrecipitation Then ComboBox2.Items.Add("雷达估测雨量") : IPTypes.Add(4)
@@ -42,7 +42,7 @@ Public Class frmFloodSimulate
         Try
             ImportFlood(Flood(ComboBox1.SelectedIndex).FilePath, ComboBox1.SelectedIndex + 1, hisFlood, 0)
             Dim simFile As String = ConfigFileSetting(FileConfig, hisFlood)
-            If ConfilValidate(FileConfig, content) > 0 Then
+            If ConfigValidate(FileConfig, content) > 0 Then
                 If frmErrInfo Is Nothing OrElse frmErrInfo.IsDisposed Then
                     frmErrInfo = New frmErrorInfomation
                 End If

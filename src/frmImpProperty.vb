@@ -227,7 +227,7 @@ Public Class frmImpProperty
                 Do Until strLine Is Nothing
 
 
-                    ReplaceBrank(strLine, strLineField)
+                    ReplaceBlank(strLine, strLineField)
                     ' The empty record that export writes last has a blank name, which the split
                     ' drops, so it has fewer than seven fields; it ends the table.
                     If UBound(strLineField) < 6 Then Exit Do
@@ -329,7 +329,7 @@ Public Class frmImpProperty
             MessageBox.Show(ex.Message, ex.Source)
         End Try
     End Sub
-    Private Sub PubDataGridIntoLanduseProperty(ByRef LanduseProper As stLanduseProperty())
+    Private Sub PutDataGridIntoLanduseProperty(ByRef LanduseProper As stLanduseProperty())
 
         Try
             Dim iLP_UB As Integer, iIndex As Integer
@@ -391,7 +391,7 @@ Public Class frmImpProperty
                 Do Until strLine Is Nothing
 
 
-                    ReplaceBrank(strLine, strLineField)
+                    ReplaceBlank(strLine, strLineField)
                     If UBound(strLineField) < 6 Then Exit Do
                     With SoiltypeProper(iLoop)
 
@@ -480,7 +480,7 @@ Public Class frmImpProperty
             MessageBox.Show(ex.Message, ex.Source)
         End Try
     End Sub
-    Private Sub PubDataGridIntoSoiltypeProperty(ByRef SoiltypeProper As stSoilTypeProperty())
+    Private Sub PutDataGridIntoSoiltypeProperty(ByRef SoiltypeProper As stSoilTypeProperty())
         Try
             Dim nSP_UB As Integer, iIndex As Integer
             With DataGridView1
@@ -555,9 +555,9 @@ Public Class frmImpProperty
     Private Sub SaveEdit()
         Select Case ImpDataType
             Case eImportDataType.eLanduse
-                PubDataGridIntoLanduseProperty(LanduseProperty)
+                PutDataGridIntoLanduseProperty(LanduseProperty)
             Case eImportDataType.eSoilType
-                PubDataGridIntoSoiltypeProperty(SoiltypeProperty)
+                PutDataGridIntoSoiltypeProperty(SoiltypeProperty)
             Case eImportDataType.eRiverNet
                 PutRiverPropertyIntoDataGrid()
         End Select

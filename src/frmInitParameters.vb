@@ -131,7 +131,7 @@ Public Class frmInitParameters
             ConfigFileSetting(FileConfig, hisFlood)
             ' A result above 0 means the config check found errors. The running state and progress
             ' display are reset before the message is shown, so the form stays usable.
-            If ConfilValidate(FileConfig, content) > 0 Then
+            If ConfigValidate(FileConfig, content) > 0 Then
                 bRunning = False
                 Button3.Visible = True
                 ProgressBar1.Visible = False
@@ -527,7 +527,7 @@ Public Class frmInitParameters
                     ' The arrays grow by one element for each data line that is read.
                     ReDim Preserve SimuQ(idx)
                     ReDim Preserve ObsQ(idx)
-                    ReplaceBrank(strContent, str)
+                    ReplaceBlank(strContent, str)
                     SimuQ(idx) = Val(str(0))
                     ObsQ(idx) = Val(str(1))
                     idx += 1
@@ -638,7 +638,7 @@ Public Class frmInitParameters
         End If
         Dim strIPType As String
         With Flood(SelectedIndex)
-            If .IsNeareastInterpolate Then
+            If .IsNearestInterpolate Then
                 ComboBox1.Items.Add("泰森多边形插值雨量")
             End If
             If .IsInverDistInterpolate Then

@@ -238,7 +238,7 @@ Public Class frmSensity
         Dim strIP As String
         If Flood(SelectedIndex).IsInterpolate Then
             With Flood(SelectedIndex)
-                If .IsNeareastInterpolate Then ComboBox3.Items.Add("泰森多边形插值雨量")
+                If .IsNearestInterpolate Then ComboBox3.Items.Add("泰森多边形插值雨量")
                 If .IsInverDistInterpolate Then ComboBox3.Items.Add("反距离权重插值雨量")
                 If .IsKrigingInterpolate Then ComboBox3.Items.Add("克里金插值雨量")
                 If .IsRadarEstimatePrecipitation Then ComboBox3.Items.Add("雷达估测雨量")
@@ -282,7 +282,7 @@ Public Class frmSensity
         Try
 
 
-            Dim strWrksapce As String = strWrkFol & "\lms.config"
+            Dim FileConfig As String = strWrkFol & "\lms.config"
             Dim hisFlood As stHistoryFlood
             Dim cntTime, cntloop As Integer
             Dim D_Value As Single
@@ -323,10 +323,10 @@ Public Class frmSensity
                 interSpacing = 0
             End If
             ' The settings of the run about to start are written before they are checked.
-            ConfigFileSetting(strWrksapce, hisFlood)
+            ConfigFileSetting(FileConfig, hisFlood)
             ' A result above 0 means validation failed. msgText then holds the reason, the UI is
             ' put back and no model run starts.
-            If ConfilValidate(strWrksapce, msgText) > 0 Then
+            If ConfigValidate(FileConfig, msgText) > 0 Then
                 bRunning = False
                 Button3.Visible = True
                 Button1.Visible = True
@@ -362,12 +362,12 @@ Public Class frmSensity
 
                     ' All runs share one lms.config. It is rewritten with the current weights just
                     ' before each run.
-                    ConfigFileSetting(strWrksapce, hisFlood)
+                    ConfigFileSetting(FileConfig, hisFlood)
                     ' Assigning the WithEvents field hooks this model's StartRun, Running and
                     ' EndRun events to the handlers below. Setting it to Nothing afterwards
                     ' unhooks them.
                     LMS = New CModel
-                    LMS.run(strWrksapce)
+                    LMS.run(FileConfig)
                     LMS = Nothing
                 Next
                 ' This restores every weight to 1 so that later config writes carry no scaling.

@@ -333,7 +333,7 @@ Public Class FrmSetRiverSection
 
                     srrItem.ReadLine()
                     strRead = srrItem.ReadLine()
-                    modMethod.ReplaceBrank(strRead, temp)
+                    modMethod.ReplaceBlank(strRead, temp)
                     dblClass(0) = temp(1)
                     dblSepValue(0) = temp(2)
 
@@ -341,7 +341,7 @@ Public Class FrmSetRiverSection
 
                         strRead = srrItem.ReadLine()
                         If strRead IsNot Nothing Then
-                            modMethod.ReplaceBrank(strRead, temp)
+                            modMethod.ReplaceBlank(strRead, temp)
                             M = M + 1
                             ' A line with fewer than seven fields leaves that class's attributes
                             ' at zero.

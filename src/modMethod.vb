@@ -92,17 +92,17 @@ Module modMethod
 
                 ' The six header lines must come in this fixed order. Only the second token of
                 ' each line is used; the keyword before it is not checked.
-                ReplaceBrank(sr.ReadLine(), charSplit)
+                ReplaceBlank(sr.ReadLine(), charSplit)
                 ImportHeadInfo.ncols = CDbl(charSplit(i))
-                ReplaceBrank(sr.ReadLine(), charSplit)
+                ReplaceBlank(sr.ReadLine(), charSplit)
                 ImportHeadInfo.nrows = CDbl(charSplit(i))
-                ReplaceBrank(sr.ReadLine(), charSplit)
+                ReplaceBlank(sr.ReadLine(), charSplit)
                 ImportHeadInfo.xllcorner = charSplit(i)
-                ReplaceBrank(sr.ReadLine(), charSplit)
+                ReplaceBlank(sr.ReadLine(), charSplit)
                 ImportHeadInfo.yllcorner = charSplit(i)
-                ReplaceBrank(sr.ReadLine(), charSplit)
+                ReplaceBlank(sr.ReadLine(), charSplit)
                 ImportHeadInfo.cellsize = charSplit(i)
-                ReplaceBrank(sr.ReadLine(), charSplit)
+                ReplaceBlank(sr.ReadLine(), charSplit)
                 ImportHeadInfo.NODATA_value = charSplit(i)
                 ' InfoGot becomes True only after all six values have parsed.
                 ImportHeadInfo.InfoGot = True
@@ -172,7 +172,7 @@ Module modMethod
             Case UCase("FlowAccumulation")
 
                 strCopyTo = strParamFol + "\para" + key + ".asc"
-                bfBasinFiles.ascFloeAccumFile = strCopyTo
+                bfBasinFiles.ascFlowAccumFile = strCopyTo
             Case UCase("Slope")
 
                 strCopyTo = strParamFol + "\para" + key + ".asc"
@@ -195,7 +195,7 @@ Module modMethod
     ''' Turns NUL, tab and CRLF into spaces, collapses runs of spaces and splits on single spaces.
     ''' For example, "ncols\t  120" becomes {"ncols", "120"}.
     ''' </summary>
-    Public Sub ReplaceBrank(ByVal strIn As String, ByRef strOut As String())
+    Public Sub ReplaceBlank(ByVal strIn As String, ByRef strOut As String())
         Try
 
             strIn = strIn.Replace(Chr(0).ToString(), " "c.ToString)
@@ -228,7 +228,7 @@ Module modMethod
             Using sr As New StreamReader(fileName)
                 Now = sr.ReadLine()
 
-                ReplaceBrank(Now, charSplit)
+                ReplaceBlank(Now, charSplit)
                 ' UBound of the split is the field count minus one, so at least five fields are
                 ' needed: start, end, interval, section count and rain count.
                 colCount = UBound(charSplit)
@@ -242,7 +242,7 @@ Module modMethod
                     hisFlood.FloodID = FloodID
                     ' The "0#" format keeps at least two digits, e.g. FloodID 7 gives "Flood07".
                     hisFlood.FloodName = "Flood" + Format(FloodID, "0#")
-                    hisFlood.IntevalOfTimeSection = Val(charSplit(2))
+                    hisFlood.IntervalOfTimeSection = Val(charSplit(2))
                     hisFlood.CountOfSections = Val(charSplit(3))
                     hisFlood.CountOfRains = Val(charSplit(4))
 
@@ -255,7 +255,7 @@ Module modMethod
                     While Not sr.EndOfStream
                         Now = sr.ReadLine()
                         If Now IsNot Nothing Then
-                            ReplaceBrank(Now, charSplit)
+                            ReplaceBlank(Now, charSplit)
                             ' Column 0 of each data row is not used, column 1 is flow, and columns
                             ' 2 to CountOfRains+1 are the rain series. For example, CountOfRains 3
                             ' reads columns 2, 3 and 4 into Rains(0..2). Rows are written by
@@ -305,7 +305,7 @@ Module modMethod
                 lastPt = fileName.LastIndexOf(".")
                 Dim charSplit(0) As String
                 Now = sr.ReadLine()
-                ReplaceBrank(Now, charSplit)
+                ReplaceBlank(Now, charSplit)
                 colCount = UBound(charSplit)
                 If colCount < 4 Then
                     MessageBox.Show("文件头格式错误", "请重新设置")
@@ -318,7 +318,7 @@ Module modMethod
                         ' The name is the file name without its folder, its first four characters
                         ' and its extension. For example, "…\abcdStorm.txt" gives "Storm".
                         .FloodName = fileName.Substring(lastSl + 5, lastPt - lastSl - 5)
-                        .IntevalOfTimeSection = Val(charSplit(2))
+                        .IntervalOfTimeSection = Val(charSplit(2))
                         .CountOfSections = Val(charSplit(3))
                         .CountOfRains = Val(charSplit(4))
                     End With
@@ -470,7 +470,7 @@ ByVal lpFileName As String) As Integer
                 ' InterpolateType is a bit mask: 1 nearest, 2 inverse distance, 4 kriging and 8
                 ' radar. For example, nearest plus kriging is stored as 5. 100 means none of them
                 ' is set.
-                If nowFlood.IsNeareastInterpolate Then
+                If nowFlood.IsNearestInterpolate Then
                     nowCount += cFloodRecord.eInterpolateType.eNearestInterpolate
                 End If
 
@@ -1110,7 +1110,7 @@ ByVal lpFileName As String) As Integer
         PeakRErr *= 100.0
     End Function
 
-    Public Sub NeareastInterpolate(ByVal aryPrecipValue(,) As Double, ByVal n As Integer, ByRef grdPrecip() As Double, ByVal SavePath As String)
+    Public Sub NearestInterpolate(ByVal aryPrecipValue(,) As Double, ByVal n As Integer, ByRef grdPrecip() As Double, ByVal SavePath As String)
         Dim c As Integer
 
         Dim r As Integer
@@ -1340,7 +1340,7 @@ ByVal lpFileName As String) As Integer
     ''' appended to, not replaced. Every section heading is added even when the section has no
     ''' errors. A caught exception returns the count reached so far.
     ''' </summary>
-    Public Function ConfilValidate(ByVal FileConfig As String, Optional ByRef errMessage As String = Nothing) As Integer
+    Public Function ConfigValidate(ByVal FileConfig As String, Optional ByRef errMessage As String = Nothing) As Integer
 
 
         Dim secLine As String = CStr(vbCrLf) + CStr("-----------------------------------------") + CStr(vbCrLf) + CStr("-----------------------------------------") + CStr(vbCrLf)

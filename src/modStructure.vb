@@ -44,7 +44,7 @@ Module modStructure
         Dim ascLanduseFile As String 'asc的土地利用网格文件名
         Dim ascSoiltypeFile As String 'asc的土壤类型网格文件名
         Dim ascFlowDirectFile As String
-        Dim ascFloeAccumFile As String
+        Dim ascFlowAccumFile As String
         Dim ascSlopeFile As String '栅格坡度
         Dim ascRivnetFile As String '河网
         Dim asdFlowIDFile As String
@@ -132,7 +132,7 @@ Module modStructure
         Private _MinFlow As Single
         Public FloodStartTime As String '洪水起始时间
         Public FloodEndTime As String '洪水结束时间
-        Public IntevalOfTimeSection As Integer '时间步长
+        Public IntervalOfTimeSection As Integer '时间步长
         Public TypeOfTimeSection As eTypeOfTime '时间步长数据类型
         ''' <summary>
         ''' This enum is a separate type from cFloodRecord.eTypeOfTime. The values match, but mixing
@@ -486,7 +486,7 @@ Module modStructure
                         ' For example, a header and 48 rows give Discharge(0..47) and a count of
                         ' 48.
                         ReDim Preserve Discharge(Cnt)
-                        ReplaceBrank(stringValue, subItems)
+                        ReplaceBlank(stringValue, subItems)
                         ' Val yields 0 for text that does not start with a number.
                         Discharge(Cnt) = CSng(Val(subItems(dType)))
                         Cnt += 1
@@ -532,14 +532,14 @@ Module modStructure
         Private _FilePath As String
         Private _IsInterpolate As Boolean
         Private _IsRadarEstimatePrecipitation As Boolean
-        Private _IsNeareastInterpolate As Boolean
+        Private _IsNearestInterpolate As Boolean
         Private _IsInverDistInterpolate As Boolean
         Private _IsKrigingInterpolate As Boolean
 
         Public FloodName As String
         Public FloodStartTime As String '洪水起始时间
         Public FloodEndTime As String '洪水结束时间
-        Public IntevalOfTimeSection As Integer '时间步长
+        Public IntervalOfTimeSection As Integer '时间步长
         Public TypeOfTimeSection As eTypeOfTime '时间步长数据类型
 
         Property FilePath() As String
@@ -594,41 +594,41 @@ Module modStructure
                 ' radar flags. Zero or any other value goes to Case Else.
                 Select Case Value
                     Case eInterpolateType.eNearestInterpolate
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                     Case eInterpolateType.eInverDistInterpolate
                         _IsInverDistInterpolate = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eInverDistInterpolate
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                         _IsInverDistInterpolate = True
                     Case eInterpolateType.eKrigingInterpolate
                         _IsKrigingInterpolate = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eKrigingInterpolate
                         _IsKrigingInterpolate = True
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                     Case eInterpolateType.eInverDistInterpolate Or eInterpolateType.eKrigingInterpolate
                         _IsKrigingInterpolate = True
                         _IsInverDistInterpolate = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eInverDistInterpolate Or eInterpolateType.eKrigingInterpolate
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                         _IsInverDistInterpolate = True
                         _IsKrigingInterpolate = True
                     Case eInterpolateType.eRadarEstimatePrecipitation
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eInverDistInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
                         _IsInverDistInterpolate = True
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eInverDistInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                         _IsInverDistInterpolate = True
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eKrigingInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
                         _IsKrigingInterpolate = True
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eKrigingInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                         _IsKrigingInterpolate = True
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eInverDistInterpolate Or eInterpolateType.eKrigingInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
@@ -636,7 +636,7 @@ Module modStructure
                         _IsKrigingInterpolate = True
                         _IsRadarEstimatePrecipitation = True
                     Case eInterpolateType.eNearestInterpolate Or eInterpolateType.eInverDistInterpolate Or eInterpolateType.eKrigingInterpolate Or eInterpolateType.eRadarEstimatePrecipitation
-                        _IsNeareastInterpolate = True
+                        _IsNearestInterpolate = True
                         _IsInverDistInterpolate = True
                         _IsKrigingInterpolate = True
                         _IsRadarEstimatePrecipitation = True
@@ -664,9 +664,9 @@ Module modStructure
                 Return _IsRadarEstimatePrecipitation
             End Get
         End Property
-        ReadOnly Property IsNeareastInterpolate() As Boolean
+        ReadOnly Property IsNearestInterpolate() As Boolean
             Get
-                Return _IsNeareastInterpolate
+                Return _IsNearestInterpolate
             End Get
         End Property
         ReadOnly Property IsInverDistInterpolate() As Boolean
@@ -683,7 +683,7 @@ Module modStructure
 
         Sub New()
             FloodName = Nothing
-            _IsNeareastInterpolate = False
+            _IsNearestInterpolate = False
             _IsInverDistInterpolate = False
             _IsKrigingInterpolate = False
             _IsRadarEstimatePrecipitation = False

@@ -20,7 +20,7 @@ Public Class MainFormTests
         Next
         Assert.Equal(1, Flood.Count)
         Assert.Equal("Flood01", Flood(0).FloodName)
-        Assert.True(Flood(0).IsNeareastInterpolate)
+        Assert.True(Flood(0).IsNearestInterpolate)
         Assert.True(main.tlInitParam.Enabled AndAlso main.tlFloodSimulate.Enabled AndAlso main.tlModelSetting.Enabled)
         Assert.Equal(4, Gridinfo.ncols)
     End Sub
