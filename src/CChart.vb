@@ -249,7 +249,7 @@ Public Class CChart
             ' With YItemCount = 5, Interval is 2 and g takes the values 0, 2, ... 10. That labels
             ' Minimum to Maximum in five steps, since each g step is worth DelY in value.
             For g As Single = 0 To 10 Step Interval
-                gra.DrawString(Format(Minimum + g * DelY, "0.0").ToString, labelFont, Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * DelH * DelY - 6))
+                gra.DrawString(Format(Minimum + g * DelY, "0.0"), labelFont, Brushes.Black, New PointF(ptCenter.X - 30, ptCenter.Y - g * DelH * DelY - 6))
                 gra.DrawLine(Pens.Black, ptCenter.X - 3, ptCenter.Y - g * DelH * DelY, ptCenter.X, ptCenter.Y - g * DelH * DelY)
 
             Next

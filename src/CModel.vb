@@ -612,14 +612,14 @@ Public Class CModel
         ' one, and the text is cut on single spaces. "ncols   120" becomes {"ncols", "120"}. A
         ' leading space yields an empty first token and shifts every value one place right.
         Try
-            strIn = strIn.Replace(Chr(0).ToString(), Chr(32).ToString())
-            strIn = strIn.Replace(vbTab, Chr(32).ToString())
-            strIn = strIn.Replace(vbNewLine, Chr(32).ToString())
-            While strIn.LastIndexOf(Space(2).ToString()) > 0
-                strIn = strIn.Replace(Space(2).ToString(), Space(1).ToString()).ToString()
+            strIn = strIn.Replace(vbNullChar, " ")
+            strIn = strIn.Replace(vbTab, " ")
+            strIn = strIn.Replace(vbNewLine, " ")
+            While strIn.LastIndexOf(Space(2)) > 0
+                strIn = strIn.Replace(Space(2), Space(1))
             End While
-            strIn = strIn.Replace(Space(1).ToString(), "|".ToString())
-            strOut = strIn.Split(CChar("|".ToString()))
+            strIn = strIn.Replace(Space(1), "|")
+            strOut = strIn.Split("|"c)
         Catch ex As Exception
             MessageBox.Show("Exception Source:" & ex.Source & vbNewLine & "Exception Message:" & ex.Message & vbNewLine, "错误消息")
         End Try

@@ -216,29 +216,29 @@ Public Class CRaster
             ' least one space. Option Strict Off converts that text implicitly, and unparsable
             ' text throws into the message box.
             Input(hfile, sDummy)     '  ncols         2974
-            startpos = sDummy.Trim.LastIndexOf(" ".ToString())
+            startpos = sDummy.Trim.LastIndexOf(" ")
             startpos = startpos + 1
             _nCols = sDummy.Substring(startpos)
             Input(hfile, sDummy)    '  nrows         1999
-            startpos = sDummy.Trim.LastIndexOf(" ".ToString())
+            startpos = sDummy.Trim.LastIndexOf(" ")
             startpos = startpos + 1
             _nRows = sDummy.Substring(startpos)
             Input(hfile, sDummy)    '  xllcorner     365472.531804
-            startpos = sDummy.Trim.LastIndexOf(" ".ToString())
+            startpos = sDummy.Trim.LastIndexOf(" ")
             startpos = startpos + 1
             _dblXcorner = sDummy.Substring(startpos)
 
             Input(hfile, sDummy)    '  yllcorner     2999926.7601
-            startpos = sDummy.Trim.LastIndexOf(" ".ToString())
+            startpos = sDummy.Trim.LastIndexOf(" ")
             startpos = startpos + 1
             _dblYcorner = sDummy.Substring(startpos)
 
             Input(hfile, sDummy)    '  cellsize      0.25
-            startpos = sDummy.Trim.LastIndexOf(" ".ToString())
+            startpos = sDummy.Trim.LastIndexOf(" ")
             startpos = startpos + 1
             _dblCellsize = sDummy.Substring(startpos)
             Input(hfile, sDummy)    '  NODATA_value  -999
-            startpos = sDummy.Trim.LastIndexOf(" ".ToString())
+            startpos = sDummy.Trim.LastIndexOf(" ")
             startpos = startpos + 1
             _dblNoValue = sDummy.Substring(startpos)
 
@@ -374,16 +374,16 @@ Public Class CRaster
     Private Sub ReplaceBlank(ByVal strIn As String, ByRef strOut() As String)
         Try
             strIn = Trim(strIn)
-            strIn = strIn.Replace(vbNullChar.ToString, " ".ToString)
-            strIn = strIn.Replace(vbTab.ToString, " ".ToString)
-            strIn = strIn.Replace(vbNewLine.ToString, " ".ToString)
+            strIn = strIn.Replace(vbNullChar, " ")
+            strIn = strIn.Replace(vbTab, " ")
+            strIn = strIn.Replace(vbNewLine, " ")
             ' Tabs, NULs and CR LF become spaces, runs are collapsed, then the text is split.
             ' "a<tab><tab>b  c" yields {"a", "b", "c"}.
-            While (strIn.LastIndexOf(Space(2).ToString) > 0)
-                strIn = strIn.Replace(Space(2).ToString, Space(1).ToString).ToString
+            While (strIn.LastIndexOf(Space(2)) > 0)
+                strIn = strIn.Replace(Space(2), Space(1))
             End While
-            strIn = strIn.Replace(Space(1).ToString, "|".ToString)
-            strOut = strIn.Split("|".ToString)
+            strIn = strIn.Replace(Space(1), "|")
+            strOut = strIn.Split("|")
         Catch ex As Exception
             MessageBox.Show("Exception Source:" & ex.Source & _
             vbNewLine & "Exception Message:" & ex.Message & _

@@ -63,11 +63,11 @@ Public Class FrmSetRiverSection
         dblSepValue(0) = dblMin + dblMax
         With DataGridView1
             .Rows(0).Cells(1).Value = dblMin.ToString + "～" + dblMax.ToString
-            .Rows(0).Cells(2).Value = "0".ToString
-            .Rows(0).Cells(3).Value = "0".ToString
-            .Rows(0).Cells(4).Value = "0".ToString
-            .Rows(0).Cells(5).Value = "0".ToString
-            .Rows(0).Cells(6).Value = "0".ToString
+            .Rows(0).Cells(2).Value = "0"
+            .Rows(0).Cells(3).Value = "0"
+            .Rows(0).Cells(4).Value = "0"
+            .Rows(0).Cells(5).Value = "0"
+            .Rows(0).Cells(6).Value = "0"
         End With
 
     End Sub

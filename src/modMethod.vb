@@ -198,15 +198,15 @@ Module modMethod
     Public Sub ReplaceBlank(ByVal strIn As String, ByRef strOut As String())
         Try
 
-            strIn = strIn.Replace(Chr(0).ToString(), " "c.ToString)
-            strIn = strIn.Replace(vbTab, " "c.ToString)
-            strIn = strIn.Replace(vbCrLf, " "c.ToString)
-            While strIn.LastIndexOf(Space(2).ToString) > 0
-                strIn = strIn.Replace(Space(2).ToString, Space(1).ToString).ToString
+            strIn = strIn.Replace(vbNullChar, " ")
+            strIn = strIn.Replace(vbTab, " ")
+            strIn = strIn.Replace(vbCrLf, " ")
+            While strIn.LastIndexOf(Space(2)) > 0
+                strIn = strIn.Replace(Space(2), Space(1))
             End While
             ' Any "|" already in the input also becomes a field separator after this point.
-            strIn = strIn.Replace(Space(1).ToString, "|".ToString)
-            strOut = strIn.Split("|".ToString)
+            strIn = strIn.Replace(Space(1), "|")
+            strOut = strIn.Split("|")
 
         Catch ex As Exception
             ' No line (Nothing) leaves no tokens, so no earlier line's tokens are read again.
@@ -537,7 +537,7 @@ ByVal lpFileName As String) As Integer
                 ' The field order ID|Name|code|X|Y|Notes must match the indices in GetRaingauge. A
                 ' "|" inside Name or Notes would shift every later field on reload.
                 ItemValue = nowGauge.ID.ToString + "|" + nowGauge.Name + "|" + nowGauge.code + "|" + nowGauge.Pos.X.ToString + "|" + nowGauge.Pos.Y.ToString + "|" + nowGauge.Notes
-                GetOrWriteIniFileString(IniFileName, "RainGauge", nowCount.ToString, ItemValue.ToString, eAccessMode.WriteProfileString)
+                GetOrWriteIniFileString(IniFileName, "RainGauge", nowCount.ToString, ItemValue, eAccessMode.WriteProfileString)
                 nowCount += 1
             Next
             ItemValue = Nothing
@@ -1343,8 +1343,8 @@ ByVal lpFileName As String) As Integer
     Public Function ConfigValidate(ByVal FileConfig As String, Optional ByRef errMessage As String = Nothing) As Integer
 
 
-        Dim secLine As String = CStr(vbCrLf) + CStr("-----------------------------------------") + CStr(vbCrLf) + CStr("-----------------------------------------") + CStr(vbCrLf)
-        Dim secLine1 As String = CStr(vbCrLf) + CStr("-----------------------") + CStr(vbCrLf)
+        Dim secLine As String = vbCrLf + "-----------------------------------------" + vbCrLf + "-----------------------------------------" + vbCrLf
+        Dim secLine1 As String = vbCrLf + "-----------------------" + vbCrLf
         Dim fCfg As CFilesConfig
         Dim Err As Integer = 0
         fCfg = New CFilesConfig
@@ -1354,136 +1354,136 @@ ByVal lpFileName As String) As Integer
 
                 .filename = FileConfig
                 .LoadConfig()
-                errMessage += secLine + ("工作目录检测") + secLine1
+                errMessage += secLine + "工作目录检测" + secLine1
                 If Not IO.Directory.Exists(.WorkSpace) Then
-                    errMessage += "工作目录不存在" + CStr(vbCrLf)
+                    errMessage += "工作目录不存在" + vbCrLf
                     Err += 1
                 End If
 
-                errMessage += secLine + ("子流域数据检测") + secLine1
+                errMessage += secLine + "子流域数据检测" + secLine1
                 If Not IO.File.Exists(.dataSubbasin) Then
-                    errMessage += "子流域文件不存在" + CStr(vbCrLf)
+                    errMessage += "子流域文件不存在" + vbCrLf
                     Err += 1
                 End If
 
-                errMessage += secLine + ("河道数据检测") + secLine1
+                errMessage += secLine + "河道数据检测" + secLine1
                 If Not IO.File.Exists(.paramRiverNet) Then
-                    errMessage += "河道单元文件不存在" + CStr(vbCrLf)
+                    errMessage += "河道单元文件不存在" + vbCrLf
                     Err += 1
                 End If
 
                 If Not IO.File.Exists(.paramRiverBottomWidth) Then
-                    errMessage += "河道底宽参数文件不存在" + CStr(vbCrLf)
+                    errMessage += "河道底宽参数文件不存在" + vbCrLf
                     Err += 1
                 End If
 
                 If Not IO.File.Exists(.paramRiverBottomSlope) Then
-                    errMessage += "河道底坡参数文件不存在" + CStr(vbCrLf)
+                    errMessage += "河道底坡参数文件不存在" + vbCrLf
                     Err += 1
                 End If
 
                 If Not IO.File.Exists(.paramRiverSideSlope) Then
-                    errMessage += "河道边坡参数文件不存在" + CStr(vbCrLf)
+                    errMessage += "河道边坡参数文件不存在" + vbCrLf
                     Err += 1
                 End If
 
                 If Not IO.File.Exists(.paramManning) Then
-                    errMessage += "河道曼宁系数文件不存在" + CStr(vbCrLf)
+                    errMessage += "河道曼宁系数文件不存在" + vbCrLf
                     Err += 1
                 End If
-                errMessage += secLine + ("土壤数据检测") + secLine1
+                errMessage += secLine + "土壤数据检测" + secLine1
                 If Not IO.File.Exists(.dataSoilType) Then
-                    errMessage += "土壤类型数据文件不存在" + CStr(vbCrLf)
+                    errMessage += "土壤类型数据文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdSoil_Zs) Then
-                    errMessage += STPropCnName(2) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += STPropCnName(2) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdSoil_Csat) Then
-                    errMessage += STPropCnName(3) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += STPropCnName(3) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdSoil_Cfc) Then
-                    errMessage += STPropCnName(4) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += STPropCnName(4) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdSoil_Ks) Then
-                    errMessage += STPropCnName(5) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += STPropCnName(5) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdSoil_b) Then
-                    errMessage += STPropCnName(6) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += STPropCnName(6) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
 
-                errMessage += secLine + ("土地利用数据检测") + secLine1
+                errMessage += secLine + "土地利用数据检测" + secLine1
                 If Not IO.File.Exists(.dataLanduse) Then
-                    errMessage += "土地利用数据文件不存在" + CStr(vbCrLf)
+                    errMessage += "土地利用数据文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdLanduse_Fper) Then
-                    errMessage += LUPropCnName(2) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += LUPropCnName(2) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdLanduse_Iu) Then
-                    errMessage += LUPropCnName(3) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += LUPropCnName(3) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
 
                 If Not IO.File.Exists(.grdLanduse_LAI) Then
-                    errMessage += LUPropCnName(4) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += LUPropCnName(4) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdLanduse_v) Then
-                    errMessage += LUPropCnName(5) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += LUPropCnName(5) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.grdLanduse_n) Then
-                    errMessage += LUPropCnName(6) + "文件不存在" + CStr(vbCrLf)
+                    errMessage += LUPropCnName(6) + "文件不存在" + vbCrLf
                     Err += 1
                 End If
-                errMessage += secLine + ("单元类型检测") + secLine1
+                errMessage += secLine + "单元类型检测" + secLine1
                 If Not IO.File.Exists(.paramSlope) Then
-                    errMessage += "坡度文件不存在" + CStr(vbCrLf)
+                    errMessage += "坡度文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.paramFlowDirection) Then
-                    errMessage += "流向数据文件不存在" + CStr(vbCrLf)
+                    errMessage += "流向数据文件不存在" + vbCrLf
                     Err += 1
                 End If
                 If Not IO.File.Exists(.paramCellType) Then
-                    errMessage += "单元类型文件不存在" + CStr(vbCrLf)
+                    errMessage += "单元类型文件不存在" + vbCrLf
                     Err += 1
                 End If
-                errMessage += secLine + ("实测流量数据检测") + secLine1
+                errMessage += secLine + "实测流量数据检测" + secLine1
                 If Not IO.File.Exists(.ObsDischarge) Then
-                    errMessage += "出口实测流量数据文件不存在" + CStr(vbCrLf)
+                    errMessage += "出口实测流量数据文件不存在" + vbCrLf
                     Err += 1
                 End If
-                errMessage += secLine + ("雨量插值数据检测") + secLine1
+                errMessage += secLine + "雨量插值数据检测" + secLine1
                 ' One interpolated rain file is expected for each time step, RnCountOfTimes in
                 ' all.
                 For rainCount As Integer = 0 To .RnCountOfTimes - 1
                     If Not IO.File.Exists(.RnValues(rainCount)) Then
-                        errMessage += "雨量插值数据" + CStr(.RnValues(rainCount)) + "文件不存在" + CStr(vbCrLf)
+                        errMessage += "雨量插值数据" + .RnValues(rainCount) + "文件不存在" + vbCrLf
                         Err += 1
                     End If
 
                 Next
-                errMessage += secLine + ("模型设置检测") + secLine1
+                errMessage += secLine + "模型设置检测" + secLine1
 
                 ' An Accum_Num of 0 is taken to mean the setting was never made.
                 If .Accum_Num = 0 Then
-                    errMessage += "汇流面积未设置" + CStr(vbCrLf)
+                    errMessage += "汇流面积未设置" + vbCrLf
                     Err += 1
                 End If
-                errMessage += secLine + ("输出设置检测") + secLine1
+                errMessage += secLine + "输出设置检测" + secLine1
                 If Not IO.Directory.Exists(strWrkFol + "\" + .FolderOfResult) Then
                     IO.Directory.CreateDirectory(strWrkFol + "\" + SimulationFolder)
                 End If
                 If .simuDischarge = Nothing Then
-                    errMessage += "出口模拟流量存储路径未设置" + CStr(vbCrLf)
+                    errMessage += "出口模拟流量存储路径未设置" + vbCrLf
                     Err += 1
                 End If
 

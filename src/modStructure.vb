@@ -149,10 +149,8 @@ Module modStructure
                 Return _FloodID
             End Get
             Set(ByVal Value As Integer)
-                ' Format pads to two digits, so 5 becomes "05". Converting back to Integer stores
-                ' 5, and 123 stays 123.
-                _FloodID = Format(Value, "0#")
-                ' Only the file name keeps the padding: FloodID 5 gives obsDischarge05.txt.
+                _FloodID = Value
+                ' The file name pads the ID to two digits: FloodID 5 gives obsDischarge05.txt.
                 _obsDischarge = "obsDischarge" & Format(Value, "0#") & ".txt"
             End Set
         End Property
@@ -185,7 +183,7 @@ Module modStructure
                 ReDim Rains(_CountOfRains)
                 Dim i As Integer
                 For i = 0 To _CountOfRains - 1
-                    Rains(i).stID = (i + 1).ToString
+                    Rains(i).stID = i + 1
                     Rains(i).CountOfValue = _CountOfSections
                 Next
             End Set
@@ -204,7 +202,7 @@ Module modStructure
 
                 Dim i As Integer
                 For i = 0 To _CountOfRains - 1
-                    Rains(i).stID = (i + 1).ToString
+                    Rains(i).stID = i + 1
                     Rains(i).CountOfValue = _CountOfSections
                 Next
             End Set
