@@ -567,29 +567,27 @@ Public Class CModel
             Application.DoEvents()
             FileSystem.FileOpen(GridFileHandle, FilName, OpenMode.Input, OpenAccess.Read)
             strRecordLine = Nothing
-            I = 1
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.ncols = CInt(strData(I))
+            Gridinfo.ncols = CInt(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.nrows = CInt(strData(I))
+            Gridinfo.nrows = CInt(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.xllcorner = CInt(strData(I))
+            Gridinfo.xllcorner = CInt(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.yllcorner = CInt(strData(I))
+            Gridinfo.yllcorner = CInt(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.cellsize = CDbl(strData(I))
+            Gridinfo.cellsize = CDbl(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.NODATA_value = CInt(strData(I))
+            Gridinfo.NODATA_value = CInt(strData(1))
             ' The array has ncols*nrows+1 slots, and the last slot is never filled.
             ReDim grd(Gridinfo.ncols * Gridinfo.nrows)
 
-            I = 0
             For I = 0 To Gridinfo.ncols * Gridinfo.nrows - 1
                 FileSystem.Input(GridFileHandle, dblData)
                 If dblData <> Gridinfo.NODATA_value Then
@@ -1299,7 +1297,6 @@ Public Class CModel
         ' Reads only the six header values into Gridinfo. The file is closed even if parsing
         ' fails.
         Dim GridFileHandle As Integer = FileSystem.FreeFile()
-        Dim I As Integer = 1
         Dim strData() As String
         Dim strRecordLine As String = Nothing
         Try
@@ -1308,22 +1305,22 @@ Public Class CModel
             FileSystem.FileOpen(GridFileHandle, FilName, OpenMode.Input, OpenAccess.Read)
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.ncols = CInt(strData(I))
+            Gridinfo.ncols = CInt(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.nrows = CInt(strData(I))
+            Gridinfo.nrows = CInt(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.xllcorner = CDbl(strData(I))
+            Gridinfo.xllcorner = CDbl(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.yllcorner = CDbl(strData(I))
+            Gridinfo.yllcorner = CDbl(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.cellsize = CDbl(strData(I))
+            Gridinfo.cellsize = CDbl(strData(1))
             FileSystem.Input(GridFileHandle, strRecordLine)
             Call ReplaceBlank(strRecordLine, strData)
-            Gridinfo.NODATA_value = CInt(strData(I))
+            Gridinfo.NODATA_value = CInt(strData(1))
         Catch ex As Exception
             MessageBox.Show("Exception Source:" & ex.Source & vbNewLine & "Exception Message:" & ex.Message & vbNewLine, "错误消息")
         End Try

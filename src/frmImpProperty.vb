@@ -686,7 +686,7 @@ Public Class frmImpProperty
     End Sub
 
     Private Sub LanduseDistribute(ByVal LanduseProper As stLanduseProperty())
-        Dim iSViewGet As CRaster = New CRaster
+        Dim iSViewGet As CRaster
         Dim strString As String = Nothing, strFileName As String = Nothing
         Dim pValueData() As Double
         ReDim pValueData(0)
@@ -802,7 +802,7 @@ Public Class frmImpProperty
     End Sub
 
     Private Sub SoiltypeDistribute(ByVal SoiltypeProper As stSoilTypeProperty())
-        Dim iSViewGet As CRaster = New CRaster
+        Dim iSViewGet As CRaster
         Dim strString As String = Nothing, strFileName As String = Nothing
         Dim pValueData() As Double
         ReDim pValueData(0)

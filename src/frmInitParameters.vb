@@ -762,7 +762,6 @@ Public Class frmInitParameters
     Private Sub tlResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlResult.Click
         Dim i As Integer
         Dim j As Integer
-        Dim k As Integer
         If Discharge.Count = 0 Then Exit Sub
         If frmRltGrd Is Nothing OrElse frmRltGrd.IsDisposed Then
             frmRltGrd = New frmResultGrid

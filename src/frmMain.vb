@@ -34,7 +34,7 @@ Public Class frmMain
                 '初始化洪水实测数据
                 Dim nPos As Integer = 0
                 Dim strTmp As String = Nothing
-                Dim tmpFR As New cFloodRecord
+                Dim tmpFR As cFloodRecord
                 ' If the Data folder is missing this throws, and the toolbar buttons below stay
                 ' disabled. The folders go in name order, so that Flood(i) is the flood numbered i + 1.
                 Dim strFolders() As String = System.IO.Directory.GetDirectories(strDataFol)
@@ -50,7 +50,6 @@ Public Class frmMain
                         ' The flood file is named after its folder. For "Flood01" it is
                         ' "Data\Flood01\dataFlood01.txt".
                         If System.IO.File.Exists(strFoldPath + "\data" + strTmp + ".txt") Then
-                            tmpFR = New cFloodRecord
                             tmpFR = ImportFlood(strFoldPath + "\data" + strTmp + ".txt")
                             ' Records that fail to import are left out of Flood.
                             If Not tmpFR Is Nothing Then
@@ -383,7 +382,7 @@ Public Class frmMain
     ''' are kept.
     ''' </summary>
     Private Sub CreateCellTypeRaster()
-        Dim newRaster As New CRaster
+        Dim newRaster As CRaster
         Dim dbArray(0) As Double
         newRaster = colRaster.Item("DEM").Clone
         newRaster.Export(dbArray)
@@ -425,7 +424,7 @@ Public Class frmMain
     ''' Same as CreateCellTypeRaster but keyed "SlopeCell". Valid cells get 2.
     ''' </summary>
     Private Sub CreateSlopeCellRaster()
-        Dim newRaster As New CRaster
+        Dim newRaster As CRaster
         Dim dbArray(0) As Double
         newRaster = colRaster.Item("DEM").Clone
         newRaster.Export(dbArray)
@@ -464,7 +463,7 @@ Public Class frmMain
     ''' the Parameter folder.
     ''' </summary>
     Private Sub CreateSubbasinRaster()
-        Dim newRaster As New CRaster
+        Dim newRaster As CRaster
         Dim dbArray(0) As Double
         newRaster = colRaster.Item("DEM").Clone
         newRaster.Export(dbArray)
@@ -504,7 +503,7 @@ Public Class frmMain
     ''' file name are spelled "ReservoieCell", and lookups elsewhere must use the same spelling.
     ''' </summary>
     Friend Sub CreateReservoirCellRaster(Optional ByVal Value As Double = 100)
-        Dim newRaster As New CRaster
+        Dim newRaster As CRaster
         Dim dbArray(0) As Double
         newRaster = colRaster.Item("DEM").Clone
         newRaster.Export(dbArray)
@@ -543,7 +542,7 @@ Public Class frmMain
     ''' Valid DEM cells get 1 and the result is written to paraRiverCell.asc.
     ''' </summary>
     Private Sub CreateRiverCellRaster()
-        Dim newRaster As New CRaster
+        Dim newRaster As CRaster
         Dim dbArray(0) As Double
         newRaster = colRaster.Item("DEM").Clone
         newRaster.Export(dbArray)

@@ -179,7 +179,7 @@ Public Class frmSensity
     ''' has the DEM's mask. Cells are stored row by row at x * nCols + y.
     ''' </summary>
     Private Sub CreateRaster(ByVal Value As Double, ByVal SavPath As String)
-        Dim aRaster As New CRaster
+        Dim aRaster As CRaster
         Dim dat() As Double = Nothing
         aRaster = colRaster.Item("DEM").Clone()
         aRaster.Export(dat)
@@ -421,7 +421,7 @@ Public Class frmSensity
 
                 Next
 
-                Dim mychart As New CChart
+                Dim mychart As CChart
                 ShowResult()
                 mychart = New CChart
                 With mychart

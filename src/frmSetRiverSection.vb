@@ -23,7 +23,7 @@ Public Class FrmSetRiverSection
     Dim dblSSlope() As Double '河道侧坡
     Dim dblManning() As Double '曼宁系数
     Private Sub FrmSetRiverSection_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim new_Raster As New CRaster
+        Dim new_Raster As CRaster
         With DataGridView1
             .RowCount = 2
             .Rows(0).HeaderCell.Value = "1"

@@ -85,25 +85,23 @@ Module modMethod
             Application.DoEvents()
             Using sr As New StreamReader(strFileName)
 
-                Dim i As Double = 1
-
                 Dim charSplit As String() = Nothing
                 Application.DoEvents()
 
                 ' The six header lines must come in this fixed order. Only the second token of
                 ' each line is used; the keyword before it is not checked.
                 ReplaceBlank(sr.ReadLine(), charSplit)
-                ImportHeadInfo.ncols = CDbl(charSplit(i))
+                ImportHeadInfo.ncols = CDbl(charSplit(1))
                 ReplaceBlank(sr.ReadLine(), charSplit)
-                ImportHeadInfo.nrows = CDbl(charSplit(i))
+                ImportHeadInfo.nrows = CDbl(charSplit(1))
                 ReplaceBlank(sr.ReadLine(), charSplit)
-                ImportHeadInfo.xllcorner = charSplit(i)
+                ImportHeadInfo.xllcorner = charSplit(1)
                 ReplaceBlank(sr.ReadLine(), charSplit)
-                ImportHeadInfo.yllcorner = charSplit(i)
+                ImportHeadInfo.yllcorner = charSplit(1)
                 ReplaceBlank(sr.ReadLine(), charSplit)
-                ImportHeadInfo.cellsize = charSplit(i)
+                ImportHeadInfo.cellsize = charSplit(1)
                 ReplaceBlank(sr.ReadLine(), charSplit)
-                ImportHeadInfo.NODATA_value = charSplit(i)
+                ImportHeadInfo.NODATA_value = charSplit(1)
                 ' InfoGot becomes True only after all six values have parsed.
                 ImportHeadInfo.InfoGot = True
 
@@ -707,7 +705,7 @@ ByVal lpFileName As String) As Integer
             Dim lineCount As Integer
             Dim PercentValue As Single
             Dim nowPercentValue As Single
-            Dim reFlood As cFloodRecord = New cFloodRecord
+            Dim reFlood As cFloodRecord
 
             GetOrWriteIniFileString(IniFileName, "Flood", "CountOfFloodRecords", sValue, eAccessMode.GetProfileString)
             recordCount = Val(sValue)
@@ -793,7 +791,6 @@ ByVal lpFileName As String) As Integer
             nowPercentValue = 3.0
             ' Rasters share the band from 3 to 93 percent, e.g. 45 rasters advance it by 2 each.
             PercentValue = 90.0F / rasterCounts
-            nowRaster = New CRaster
             colRaster.Clear()
             For Each key As String In rasterKeys
                 ' Empty keys can come from an empty RasterKey part or from a doubled separator,
@@ -1084,7 +1081,6 @@ ByVal lpFileName As String) As Integer
         Dim tempO As Single
         Dim tempQ As Single
         Dim iPeakO As Integer    'Time Of Observing data
-        Dim iPeakQ As Integer    'Time Of Simulating data
         Dim TotCell As Integer
         Dim Js As Integer = UBound(O)
         PeakO = O(0)
@@ -1140,7 +1136,6 @@ ByVal lpFileName As String) As Integer
             End If
         Next
 
-        nowRaster = New CRaster
 
         nowRaster = colRaster.Item("DEM").Clone
         For rainDate As Integer = 1 To n
@@ -1217,7 +1212,6 @@ ByVal lpFileName As String) As Integer
             End If
         Next
 
-        nowRaster = New CRaster
 
         nowRaster = colRaster.Item("DEM").Clone
         For rainDate As Integer = 1 To n

@@ -234,7 +234,6 @@ Module modStructure
 
         Function MaxRainValue(ByVal StationID As Integer) As Single
             Dim rainvalue As Single
-            Dim i As Integer
             ' StationID is used directly as the array index into Rains and is not looked up by
             ' stID. For a too-large ID a message box is shown and 0 is returned.
             If _CountOfRains <= StationID Then
@@ -257,7 +256,6 @@ Module modStructure
         ''' </summary>
         Function MaxFlowValue() As Single
             Dim flowvalue As Single
-            Dim i As Integer
             _MaxFlow = Flow(0)
             For Each flowvalue In Flow
 
@@ -285,7 +283,6 @@ Module modStructure
 
         Function MinRainValue(ByVal StationID As Integer) As Single
             Dim rainvalue As Single
-            Dim i As Integer
             ' Same index rule as MaxRainValue(StationID): a too-large ID shows a message and
             ' returns 0.
             If _CountOfRains <= StationID Then
@@ -304,7 +301,6 @@ Module modStructure
 
         Function MinFlowValue() As Single
             Dim flowvalue As Single
-            Dim i As Integer
             _MinFlow = Flow(0)
             For Each flowvalue In Flow
                 If flowvalue < _MinFlow Then
@@ -431,7 +427,6 @@ Module modStructure
         ReadOnly Property MinValue() As Single
             Get
                 Dim flowvalue As Single
-                Dim i As Integer
                 ' The minimum is computed on the first read and then returned as stored, even if
                 ' Discharge changes later.
                 If Not _MinGot Then
@@ -452,7 +447,6 @@ Module modStructure
         ReadOnly Property MaxValue() As Single
             Get
                 Dim flowvalue As Single
-                Dim i As Integer
                 ' The maximum is computed on the first read and then returned as stored, even if
                 ' Discharge changes later.
                 If Not _MaxGot Then
