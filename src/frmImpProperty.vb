@@ -246,7 +246,6 @@ Public Class frmImpProperty
                         If Not .Name Is Nothing Then iLoop += 1
                     End With
                     If iLoop >= nLP Then Exit Do
-                    strLine = Nothing
                     strLine = sr.ReadLine()
 
                 Loop
@@ -406,7 +405,6 @@ Public Class frmImpProperty
                         If Not .Name Is Nothing Then iLoop += 1
                     End With
                     If iLoop >= nSP Then Exit Do
-                    strLine = Nothing
                     strLine = sr.ReadLine()
 
                 Loop
@@ -777,7 +775,6 @@ Public Class frmImpProperty
             ' Each parameter is written to the parameter folder as <LUPropFName(ID)>.asc,
             ' replacing any file of that name.
             strFile = strParamFol & "\" & LUPropFName(ID) & ".asc"
-            oRas = Nothing
             oRas = colRaster.Item("Landuse").Clone()
             ' A raster already registered under strKey gets its cells replaced in place. Otherwise
             ' the clone of the land-use raster takes the key, so the new raster has the land-use
@@ -883,7 +880,6 @@ Public Class frmImpProperty
         strKey = STPropKey(ID)
 
         strFile = strParamFol & "\" & STPropFName(ID) & ".asc"
-        oRas = Nothing
         oRas = colRaster.Item("Soiltype").Clone()
         If Not colRaster.Item(strKey) Is Nothing Then
             colRaster.Item(strKey).Import(Cell)

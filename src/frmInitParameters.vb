@@ -198,7 +198,6 @@ Public Class frmInitParameters
                 .RowCount = nLoop + 1
             End With
             For i = 0 To nLoop - 1
-                disQ = Nothing
                 disQ = New CDischarge
                 disQ.ImportDischarge(strSimulFol & "\" & simuDischarge & strOpResult(i) & ".txt", CDischarge.eDischargeType.eSimulation)
                 Discharge.Add(disQ)
@@ -559,7 +558,6 @@ Public Class frmInitParameters
 
     Private Sub PictureBox2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            SaveMap = Nothing
             SaveMap = bMap1
         End If
     End Sub
@@ -574,7 +572,6 @@ Public Class frmInitParameters
 
     Private Sub PictureBox3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            SaveMap = Nothing
             SaveMap = bMap2
         End If
 
@@ -590,7 +587,6 @@ Public Class frmInitParameters
 
     Private Sub PictureBox4_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox4.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            SaveMap = Nothing
             SaveMap = bMap3
         End If
     End Sub
@@ -605,7 +601,6 @@ Public Class frmInitParameters
 
     Private Sub PictureBox5_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
-            SaveMap = Nothing
             SaveMap = bMap4
         End If
     End Sub

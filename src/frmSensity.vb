@@ -393,7 +393,6 @@ Public Class frmSensity
                     .RowCount = cntloop + 1
                 End With
                 For cntTime = 0 To cntloop - 1
-                    aCDischarge = Nothing
                     aCDischarge = New CDischarge
                     aCDischarge.ImportDischarge(strSimulFol & "\SensityDisCharge" & SelParamKey & Param(cntTime) & ".txt", CDischarge.eDischargeType.eSimulation)
                     Discharge.Add(aCDischarge)
