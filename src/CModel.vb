@@ -1862,12 +1862,10 @@ Public Class CModel
             cellLength(direct, l_Length)
             cellsize = Gridinfo.cellsize * l_Length
             subid = grdSubbasin(y * ncols + x)                                     '取得当前单元所在的子流域号
-            Dim slope_tmp = grdSlope(y * ncols + x)
-            Dim tmp1 As Double = Gridinfo.cellsize
             m = 0.6
             ' Uses the full cell width in place of a wetted perimeter, treating flow as a
             ' sheet over the cell.
-            alpha = power(grdLanduse_n(y * ncols + x) * power(tmp1, 0.6667) * power(slope_tmp, -0.5) / 3600, m)
+            alpha = power(grdLanduse_n(y * ncols + x) * power(Gridinfo.cellsize, 0.6667) * power(grdSlope(y * ncols + x), -0.5) / 3600, m)
             P = (grdRs(y * ncols + x) + grdQlat(y * ncols + x) + grdQg(y * ncols + x)) * 0.001 * (Gridinfo.cellsize / l_Length) / time_delta
             If grdCellType(y * ncols + x) = 2 Then
                 j = 0

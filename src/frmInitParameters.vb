@@ -99,14 +99,14 @@ Public Class frmInitParameters
         Dim WithFinValue As Single
         Dim WithIncre As Single
         Dim nLoop As Int32
-        Dim nStart5 As DateTime
+        Dim startTime As DateTime
         Dim hisFlood As New stHistoryFlood
 
         Try
             FileConfig = strWrkFol & "\lms.config"
 
             nLoop = Val(NumericUpDown1.Value)
-            nStart5 = Now()
+            startTime = Now()
             ' Without any flood there is nothing to import, and Flood(SelectedIndex) below would
             ' fail.
             If Flood.Count <= 0 Then
@@ -317,7 +317,7 @@ Public Class frmInitParameters
             frmMain.tlProcessBar.Visible = False
             frmMain.tlProcessLabel.Text = Nothing
             content = "初始含水量分析计算结束" & vbCrLf & _
-                        "本次计算时间从" & vbCrLf & nStart5 & "～" & Now & vbCrLf & "共耗时：" & vbCrLf & DateDiff(DateInterval.Second, nStart5, Now()) & " s" & _
+                        "本次计算时间从" & vbCrLf & startTime & "～" & Now & vbCrLf & "共耗时：" & vbCrLf & DateDiff(DateInterval.Second, startTime, Now()) & " s" & _
                         vbCrLf & "---------------------------------------" & vbCrLf & _
                         "---------------------------------------" & vbCrLf & _
                         "计算结束，文件已保存于：" & vbCrLf & strSimulFol & vbCrLf & _

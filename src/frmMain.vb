@@ -308,7 +308,6 @@ Public Class frmMain
 
 
     Private Sub ImportBaseData()
-        Dim nSsn As Integer
         ' Clearing both collections lets a second folder selection start fresh instead of adding
         ' to the previous project's rasters and floods.
         Flood.Clear()
@@ -354,16 +353,12 @@ Public Class frmMain
                 Application.DoEvents()
 
                 lblInfo = "正在读取土地利用数据"
-                If ImportCRaster(strDataFol + "\dataLanduse.asc", "Landuse", eImportRaster.eImportAndCopy, "土地利用类型") = 1 Then
-                    nSsn += 1
-                End If
+                ImportCRaster(strDataFol + "\dataLanduse.asc", "Landuse", eImportRaster.eImportAndCopy, "土地利用类型")
                 lblInfo = "完成读取土地利用数据"
                 Application.DoEvents()
 
                 lblInfo = "正在读取土壤类型数据"
-                If ImportCRaster(strDataFol + "\dataSoiltype.asc", "Soiltype", eImportRaster.eImportAndCopy, "土壤类型") = 1 Then
-                    nSsn += 1
-                End If
+                ImportCRaster(strDataFol + "\dataSoiltype.asc", "Soiltype", eImportRaster.eImportAndCopy, "土壤类型")
                 lblInfo = "完成读取土壤类型数据"
                 lblInfo = ""
 

@@ -1110,14 +1110,10 @@ ByVal lpFileName As String) As Integer
         Dim c As Integer
 
         Dim r As Integer
-        Dim RainGAge() As Integer
         Dim tempDist As Double
         Dim MinDist As Double = 99999999999999
         Dim tGaugeNum As Integer
-        Dim RGcnt As Integer = RainGauge.Count
-        ReDim RainGAge(RGcnt)
         Dim nowRaster As CRaster
-        Dim cTemp() As Integer = New Integer(RGcnt) {}
         Dim DEM(0) As Double
         Dim x As Double
         Dim y As Double
