@@ -30,7 +30,7 @@ Public Class frmImpProperty
     ''' </summary>
     Public Function SetControl(Optional ByVal ImpType As eImportDataType = eImportDataType.eLanduse) As Integer
         Dim strProperty As String, bSet As Boolean = False
-        Dim iRClp As CRaster = New CRaster
+        Dim iRClp As CRaster
         Dim iCount As Integer, iValue() As Integer, vValue() As Double
         ReDim vValue(0)
         ReDim iValue(0)
